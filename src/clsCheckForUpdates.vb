@@ -721,4 +721,84 @@ Public Class clsCheckForUpdates
         End Try
     End Function
 
+    ''' <summary>
+    ''' Loads each table marked UpdateAvailable from its downloaded file, in one database
+    ''' transaction per table, so a file that fails to load leaves the old rows. The file's first
+    ''' line is its date; every other line is a '|' row in the order of the table's columns. The
+    ''' file's date is then recorded in LastUpdated. Returns the tables that were loaded.
+    ''' </summary>
+    Public Function UpdateFiles() As List(Of clsAReferenceTable)
+        Dim lstUpdated As New List(Of clsAReferenceTable)
+        Dim oLastUpdated As New clsAReferenceTable("LastUpdated", "", False)
+
+        frmMain.Log.LogInfo = "clsCheckForUpdates.UpdateFiles.Begin"
+        oLastUpdated.AddColumn("ReferenceTable", 255)
+        oLastUpdated.AddColumn("LastUpdate", 10)
+        For Each oRefTable As clsAReferenceTable In _lstUpdateFiles
+            If oRefTable.UpdateAvailable Then
+                Try
+                    Dim astrLines() As String = File.ReadAllLines(oRefTable.DownloadName)
+                    If Not oRefTable.CheckSumIsValid(CULng(astrLines.Length)) Then
+                        Throw New InvalidDataException(astrLines.Length.ToString & " lines, the update site lists " & oRefTable.CheckSum.ToString)
+                    End If
+                    _loadTable(oRefTable, astrLines, oLastUpdated)
+                    oRefTable.UpdateAvailable = False
+                    lstUpdated.Add(oRefTable)
+                    frmMain.Log.LogInfo = "clsCheckForUpdates.UpdateFiles loaded [" & oRefTable.TableName & "]"
+                Catch ex As Exception
+                    frmMain.Log.LogError = "clsCheckForUpdates.UpdateFiles [" & oRefTable.TableName & "] not loaded ex [" & ex.Message & "]"
+                End Try
+            End If
+        Next
+        frmMain.Log.LogInfo = "clsCheckForUpdates.UpdateFiles.End"
+        Return lstUpdated
+    End Function
+
+    Private Sub _loadTable(ByVal poRefTable As clsAReferenceTable, ByVal pastrLines() As String, ByVal poLastUpdated As clsAReferenceTable)
+        Dim oConnection As SQLiteConnection = New clsQuery().DBConnection
+
+        oConnection.Open()
+        Try
+            Using oTransaction As SQLiteTransaction = oConnection.BeginTransaction()
+                ' The table's own columns, in their order, give the layout of the file's rows.
+                If poRefTable.Columns.Count = 0 Then
+                    Using oCommand As New SQLiteCommand("Select * From " & poRefTable.TableName & " Limit 0", oConnection),
+                          oReader As SQLiteDataReader = oCommand.ExecuteReader()
+                        For i As Integer = 0 To oReader.FieldCount - 1
+                            poRefTable.AddColumn(oReader.GetName(i), 255)
+                        Next
+                    End Using
+                End If
+                _execute(oConnection, poRefTable.DeleteStatement, Nothing, Nothing)
+                For nLine As Integer = 1 To pastrLines.Length - 1
+                    If pastrLines(nLine).Length > 0 Then
+                        _execute(oConnection, poRefTable.InsertStatementAsParameters, poRefTable, pastrLines(nLine).Split("|"c))
+                    End If
+                Next
+                Using oCommand As New SQLiteCommand("Delete From LastUpdated Where ReferenceTable = @ReferenceTable", oConnection)
+                    oCommand.Parameters.AddWithValue("@ReferenceTable", poRefTable.TableName)
+                    oCommand.ExecuteNonQuery()
+                End Using
+                _execute(oConnection, poLastUpdated.InsertStatementAsParameters, poLastUpdated, {poRefTable.TableName, clsDate.AsString(poRefTable.LastUpdated)})
+                oTransaction.Commit()
+            End Using
+        Finally
+            oConnection.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Binds pastrValues to poTable's columns in order; a missing value is bound as NULL.
+    ''' </summary>
+    Private Sub _execute(ByVal poConnection As SQLiteConnection, ByVal pstrSQL As String, ByVal poTable As clsAReferenceTable, ByVal pastrValues() As String)
+        Using oCommand As New SQLiteCommand(pstrSQL, poConnection)
+            If poTable IsNot Nothing Then
+                For i As Integer = 0 To poTable.Columns.Count - 1
+                    oCommand.Parameters.AddWithValue("@" & poTable.Columns(i).ColumnName, If(i < pastrValues.Length, pastrValues(i), Nothing))
+                Next
+            End If
+            oCommand.ExecuteNonQuery()
+        End Using
+    End Sub
+
 End Class

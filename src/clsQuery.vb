@@ -15,7 +15,7 @@ Public Class clsQuery
         Get
             ' The file is always looked up beside the executable. The string is rebuilt and logged
             ' on every Get, but it is used only when no connection is stored yet.
-            Dim strCon As String = "Data Source=" & Application.StartupPath & "\" & "QATransactionGenerator.db; Version=3;"
+            Dim strCon As String = "Data Source=" & Application.StartupPath & "/" & "QATransactionGenerator.db; Version=3;"
             frmMain.Log.LogInfo = "clsQuery.DBConnection.Get [" & strCon & "]"
             ' One connection object is created and reused for every operation. Each method opens
             ' it and closes it again, and a connection assigned through Set replaces it as is.

@@ -29,8 +29,8 @@ Public Class frmFlowRateVerification
     ''' Reported unit is given "FLOW" as its first argument and an empty value.
     ''' </summary>
     Private _oReportedUnit As New clsReportedUnit("FLOW", "")
-    Private _oMonitorFlowRate As New clsBaseMonitorFlowRate(clsFieldComponent.FieldDefinitions.MonitorFlowRate)
-    Private _oAssessmentFlowRate As New clsBaseAssessmentFlowRate(clsFieldComponent.FieldDefinitions.AssessmentFlowRate)
+    Private _oMonitorFlowRate As New clsBaseMonitorFlowRate(clsFieldComponent.FieldDefinitions.MonitorFlowRate, "")
+    Private _oAssessmentFlowRate As New clsBaseAssessmentFlowRate(clsFieldComponent.FieldDefinitions.AssessmentFlowRate, "")
 
     ''' <summary>
     ''' As on the proficiency test screen, all options are set here without calling the base method.
