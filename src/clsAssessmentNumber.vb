@@ -63,7 +63,7 @@ Public Class clsAssessmentNumber
     Public Overrides Function Value() As String
         ' Unlike the concentration field, the text is published exactly as typed, with no numeric
         ' reformatting.
-        Return (_txb.Text)
+        Return (_txb.ToString())
     End Function
 
 #End Region

@@ -318,6 +318,8 @@ Public Class clsBaseLevelAssessmentConcentration
                             If (strAssessmentConcentration.Length = 0) Then
                                 Me.ErrorMessage = Me.RequiredMessage()
                                 nResult = frmTransactionBase.ValidationStates.enError
+                            Else
+                                nResult = frmTransactionBase.ValidationStates.enValid
                             End If
 
                         Else

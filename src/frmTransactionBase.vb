@@ -236,8 +236,10 @@ Public Class frmTransactionBase
                 oArgs.Add(oField.FieldDefinition, _elementValue(poTransaction, oField.FieldDefinition))
 
                 Dim enField As ValidationStates = oField.Validate(oArgs)
-                If enField = ValidationStates.enError Then lstMessages.Add(oField.ErrorMessage)
-                If enField = ValidationStates.enWarning Then lstMessages.Add(oField.WarningMessage)
+                Dim strMessage As String = ""
+                If enField = ValidationStates.enError Then strMessage = oField.ErrorMessage
+                If enField = ValidationStates.enWarning Then strMessage = oField.WarningMessage
+                If strMessage.Length > 0 Then lstMessages.Add(strMessage)
                 If enField > enResult Then enResult = enField
             End If
         Next

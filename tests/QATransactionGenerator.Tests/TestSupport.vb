@@ -1,0 +1,195 @@
+Imports System.Data.SQLite
+Imports System.Reflection
+Imports System.Threading
+Imports QATransactionGenerator.clsFieldComponent
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's windows on one UI thread for all tests, starts the main window on a new
+''' database for each test, and answers the dialogs the program opens.
+''' </summary>
+Public Module TestSupport
+    Private _oInvoker As Control
+    Private _oMain As frmMain
+
+    Public ReadOnly Property ProgramFolder As String
+        Get
+            Return Application.StartupPath
+        End Get
+    End Property
+
+    Private Function Invoker() As Control
+        If _oInvoker Is Nothing Then
+            Dim oStarted As New ManualResetEvent(False)
+            Dim oThread As New Thread(Sub()
+                                          _oInvoker = New Control()
+                                          _oInvoker.CreateControl()
+                                          oStarted.Set()
+                                          Application.Run()
+                                      End Sub)
+            oThread.SetApartmentState(ApartmentState.STA)
+            oThread.IsBackground = True
+            oThread.Start()
+            oStarted.WaitOne()
+        End If
+        Return _oInvoker
+    End Function
+
+    ''' <summary>
+    ''' Runs pAction on the UI thread and waits for it. Each modal dialog it opens is handed in turn
+    ''' to the next of pDialogs, which must answer it.
+    ''' </summary>
+    Public Sub OnUi(ByVal pAction As Action, ByVal ParamArray pDialogs() As Action(Of Form))
+        Dim oRunning As IAsyncResult = Invoker().BeginInvoke(pAction)
+        Dim oLast As Form = Nothing
+
+        For Each pDialog As Action(Of Form) In pDialogs
+            Dim oDialog As Form = _waitForDialog(oRunning, oLast)
+            Invoker().Invoke(pDialog, oDialog)
+            oLast = oDialog
+        Next
+        Invoker().EndInvoke(oRunning)
+    End Sub
+
+    Public Function OnUi(Of T)(ByVal pFunction As Func(Of T)) As T
+        Return CType(Invoker().Invoke(pFunction), T)
+    End Function
+
+    Private Function _waitForDialog(ByVal poRunning As IAsyncResult, ByVal poLast As Form) As Form
+        Dim bLastClosed As Boolean = poLast Is Nothing
+        Dim dtLimit As Date = Now.AddSeconds(60)
+
+        Do
+            Dim oTop As Form = OnUi(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal))
+            If poLast IsNot Nothing AndAlso Not OnUi(Function() poLast.Visible) Then bLastClosed = True
+            If oTop IsNot Nothing AndAlso (oTop IsNot poLast OrElse bLastClosed) Then Return oTop
+            If poRunning.IsCompleted Then
+                Invoker().EndInvoke(poRunning)
+                Throw New Xunit.Sdk.XunitException("The program opened no further dialog")
+            End If
+            If Now > dtLimit Then Throw New TimeoutException("No dialog opened")
+            Thread.Sleep(50)
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Closes the running main window, makes a new database from the program's schema and
+    ''' pastrSql, and starts the main window on it as the program does.
+    ''' </summary>
+    Public Function StartProgram(ByVal ParamArray pastrSql() As String) As frmMain
+        OnUi(Sub()
+                 If _oMain IsNot Nothing Then
+                     _oMain.Close()
+                     QATransactionGenerator.My.MyProject.Forms.frmMain = Nothing
+                 End If
+             End Sub)
+        Dim strDatabase As String = Path.Combine(ProgramFolder, "QATransactionGenerator.db")
+        File.Delete(strDatabase)
+        ExecuteSql(File.ReadAllText(Path.Combine(ProgramFolder, "QATransactionGenerator.sql")))
+        For Each strSql As String In pastrSql
+            ExecuteSql(strSql)
+        Next
+        OnUi(Sub()
+                 _oMain = QATransactionGenerator.My.MyProject.Forms.frmMain
+                 _oMain.Show()
+             End Sub)
+        Return _oMain
+    End Function
+
+    Public Sub ExecuteSql(ByVal pstrSql As String)
+        Using oConnection As New SQLiteConnection("Data Source=" & Path.Combine(ProgramFolder, "QATransactionGenerator.db") & ";Version=3;")
+            oConnection.Open()
+            Using oCommand As New SQLiteCommand(pstrSql, oConnection)
+                oCommand.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Function QueryValue(ByVal pstrSql As String) As Object
+        Using oConnection As New SQLiteConnection("Data Source=" & Path.Combine(ProgramFolder, "QATransactionGenerator.db") & ";Version=3;")
+            oConnection.Open()
+            Using oCommand As New SQLiteCommand(pstrSql, oConnection)
+                Return oCommand.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Public Function Rows(ByVal poMain As frmMain) As List(Of ucTransaction)
+        Return OnUi(Function() poMain.pnlTransactions.Controls.OfType(Of ucTransaction).ToList())
+    End Function
+
+#Region "Answering dialogs"
+    Public Function Find(Of T As Control)(ByVal poParent As Control, ByVal pfnMatch As Func(Of T, Boolean)) As T
+        For Each oChild As Control In poParent.Controls
+            Dim oMatch As T = TryCast(oChild, T)
+            If oMatch IsNot Nothing AndAlso pfnMatch(oMatch) Then Return oMatch
+            oMatch = Find(oChild, pfnMatch)
+            If oMatch IsNot Nothing Then Return oMatch
+        Next
+        Return Nothing
+    End Function
+
+    Public Sub ClickButton(ByVal poForm As Form, ByVal pstrText As String)
+        Dim oButton As Button = Find(Of Button)(poForm, Function(b) b.Text.Replace("&", "") = pstrText)
+        Assert.True(oButton IsNot Nothing, "No button [" & pstrText & "] on " & poForm.Text)
+        oButton.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The text of a message box (Mono's message box form keeps it in a field).
+    ''' </summary>
+    Public Function MessageText(ByVal poForm As Form) As String
+        Dim oField As FieldInfo = poForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return CStr(oField.GetValue(poForm))
+    End Function
+
+    ''' <summary>
+    ''' Answers a message box with pstrButton after adding its text to plstTexts.
+    ''' </summary>
+    Public Function Answer(ByVal plstTexts As List(Of String), Optional ByVal pstrButton As String = "OK") As Action(Of Form)
+        Return Sub(f)
+                   plstTexts.Add(MessageText(f))
+                   ClickButton(f, pstrButton)
+               End Sub
+    End Function
+
+    Public Function Answer(Optional ByVal pstrButton As String = "OK") As Action(Of Form)
+        Return Answer(New List(Of String), pstrButton)
+    End Function
+#End Region
+
+#Region "Entry forms"
+    Public Function Fields(ByVal poForm As frmTransactionBase) As List(Of clsFieldComponent)
+        Return CType(GetType(frmTransactionBase).GetField("_lstFields", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(poForm), List(Of clsFieldComponent))
+    End Function
+
+    ''' <summary>
+    ''' Enters each "FieldName=value" into the form's field as a choice or typing of the user would.
+    ''' </summary>
+    Public Sub Fill(ByVal poForm As frmTransactionBase, ByVal ParamArray pastrValues() As String)
+        For Each strValue As String In pastrValues
+            Dim astrParts() As String = strValue.Split({"="c}, 2)
+            Dim enField As FieldDefinitions = CType([Enum].Parse(GetType(FieldDefinitions), astrParts(0)), FieldDefinitions)
+            Fields(poForm).First(Function(f) f.FieldDefinition = enField).SetValue(astrParts(1))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A dialog answer that fills an entry form and presses pstrButton.
+    ''' </summary>
+    Public Function Enter(ByVal pstrButton As String, ByVal ParamArray pastrValues() As String) As Action(Of Form)
+        Return Sub(f)
+                   Fill(CType(f, frmTransactionBase), pastrValues)
+                   ClickButton(f, pstrButton)
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' The answer to New Transaction's picker: the button of the assessment type.
+    ''' </summary>
+    Public Function Pick(ByVal pstrButtonName As String) As Action(Of Form)
+        Return Sub(f) Find(Of Button)(f, Function(b) b.Name = pstrButtonName).PerformClick()
+    End Function
+#End Region
+End Module
