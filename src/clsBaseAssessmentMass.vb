@@ -141,10 +141,8 @@ Public Class clsBaseAssessmentMass
     ''' <param name="poField"></param>
     ''' <remarks></remarks>
     Overrides Sub RestrictToObjects(ByRef poField As clsFieldComponent)
-        Dim strAssessmentDate As String
-
         If poField.FieldDefinition = clsFieldComponent.FieldDefinitions.AssessmentDate Then
-            strAssessmentDate = clsDate.AsString(poField.ToString, "") '-- The assessment date is preferred to be MM/dd/yyyy
+            _strAssessmentDate = clsDate.AsString(poField.ToString, "") '-- The assessment date is preferred to be MM/dd/yyyy
         End If
         If poField.FieldDefinition = clsFieldComponent.FieldDefinitions.ParameterCode Then
             _strParameterCode = poField.ToString

@@ -65,13 +65,16 @@ Public Class frmFlowRateVerification
         _oActionIndicator.AddControlToValidateAgainst(_oMonitorFlowRate)
         _oActionIndicator.AddControlToValidateAgainst(_oAssessmentFlowRate)
 
-        ' This is the same restriction chain as the proficiency test screen, except that nothing
-        ' restricts assessment flow rate.
+        ' This is the restriction chain of the proficiency test screen, except that nothing
+        ' restricts assessment flow rate, and that state and county also restrict parameter code,
+        ' whose list starts empty and is filled once state, county and site are known.
         _oStateCodeTribalIndicator.AddRestrictToControl(_oCountyCodeTribalCode)
         _oStateCodeTribalIndicator.AddRestrictToControl(_oSiteNumber)
         _oStateCodeTribalIndicator.AddRestrictToControl(_oPOC)
         _oCountyCodeTribalCode.AddRestrictToControl(_oSiteNumber)
         _oCountyCodeTribalCode.AddRestrictToControl(_oPOC)
+        _oStateCodeTribalIndicator.AddRestrictToControl(_oParameterCode)
+        _oCountyCodeTribalCode.AddRestrictToControl(_oParameterCode)
         _oSiteNumber.AddRestrictToControl(_oParameterCode)
         _oSiteNumber.AddRestrictToControl(_oPOC)
         _oParameterCode.AddRestrictToControl(_oPOC)

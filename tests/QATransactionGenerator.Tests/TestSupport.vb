@@ -74,19 +74,28 @@ Public Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Closes the running main window, makes a new database from the program's schema and
-    ''' pastrSql, and starts the main window on it as the program does.
+    ''' Closes the running main window, makes a new database from the program's schema (or a copy of
+    ''' pstrTemplate) and pastrSql, and starts the main window on it as the program does.
     ''' </summary>
     Public Function StartProgram(ByVal ParamArray pastrSql() As String) As frmMain
+        Return _startProgram(Nothing, pastrSql)
+    End Function
+
+    Private Function _startProgram(ByVal pstrTemplate As String, ByVal pastrSql() As String) As frmMain
+        Dim strDatabase As String = Path.Combine(ProgramFolder, "QATransactionGenerator.db")
+
         OnUi(Sub()
                  If _oMain IsNot Nothing Then
                      _oMain.Close()
                      QATransactionGenerator.My.MyProject.Forms.frmMain = Nothing
                  End If
              End Sub)
-        Dim strDatabase As String = Path.Combine(ProgramFolder, "QATransactionGenerator.db")
         File.Delete(strDatabase)
-        ExecuteSql(File.ReadAllText(Path.Combine(ProgramFolder, "QATransactionGenerator.sql")))
+        If pstrTemplate Is Nothing Then
+            ExecuteSql(File.ReadAllText(Path.Combine(ProgramFolder, "QATransactionGenerator.sql")))
+        Else
+            File.Copy(pstrTemplate, strDatabase)
+        End If
         For Each strSql As String In pastrSql
             ExecuteSql(strSql)
         Next
@@ -118,6 +127,74 @@ Public Module TestSupport
     Public Function Rows(ByVal poMain As frmMain) As List(Of ucTransaction)
         Return OnUi(Function() poMain.pnlTransactions.Controls.OfType(Of ucTransaction).ToList())
     End Function
+
+#Region "Update site"
+    Private _strReferenceDatabase As String = Nothing
+
+    ''' <summary>
+    ''' Serves a copy of stubs/update-site, which pfnChange may alter first, on 127.0.0.1 and points
+    ''' the program at it. The server is stopped when the tests end.
+    ''' </summary>
+    Public Sub ServeUpdateSite(Optional ByVal pfnChange As Action(Of String) = Nothing)
+        Dim strSite As String = Path.Combine(Path.GetTempPath(), "qat-site-" & Guid.NewGuid.ToString("N"))
+        Dim strSource As String = Path.GetFullPath(Path.Combine(ProgramFolder, "..", "..", "..", "..", "..", "stubs", "update-site"))
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+
+        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
+            Dim strTarget As String = strSite & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.Copy(strFile, strTarget)
+        Next
+        If pfnChange IsNot Nothing Then pfnChange(strSite)
+
+        oListener.Start()
+        Dim nPort As Integer = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
+        oListener.Stop()
+        Dim oServer As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 " & nPort & " --directory " & strSite) With {.UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not oServer.HasExited Then oServer.Kill()
+        clsCheckForUpdates.BaseURL = "http://127.0.0.1:" & nPort & "/"
+        For i As Integer = 1 To 100
+            Try
+                Using oClient As New Net.WebClient
+                    oClient.DownloadString(clsCheckForUpdates.BaseURL & "qat_update.txt")
+                End Using
+                Exit For
+            Catch ex As Net.WebException
+                Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs Check For Updates from the main window and returns the texts of the pnBoxes message
+    ''' boxes it shows, closing the update details page after them when pbDetails.
+    ''' </summary>
+    Public Function CheckForUpdates(ByVal poMain As frmMain, ByVal pnBoxes As Integer, ByVal pbDetails As Boolean) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Dim lstDialogs As New List(Of Action(Of Form))
+
+        For i As Integer = 1 To pnBoxes
+            lstDialogs.Add(Answer(lstTexts))
+        Next
+        If pbDetails Then lstDialogs.Add(Sub(f) ClickButton(f, "Close"))
+        OnUi(Sub() poMain.mnuCheckForUpdates.PerformClick(), lstDialogs.ToArray())
+        Return lstTexts
+    End Function
+
+    ''' <summary>
+    ''' Starts the main window on a database that Check For Updates filled from the stand-in site,
+    ''' plus pastrSql. The first call runs the check; later calls start from a copy of its result.
+    ''' </summary>
+    Public Function StartProgramWithReferenceData(ByVal ParamArray pastrSql() As String) As frmMain
+        If _strReferenceDatabase Is Nothing Then
+            ServeUpdateSite()
+            CheckForUpdates(StartProgram(), 2, True)
+            _strReferenceDatabase = Path.Combine(ProgramFolder, "Reference.db")
+            File.Copy(Path.Combine(ProgramFolder, "QATransactionGenerator.db"), _strReferenceDatabase, True)
+        End If
+        Return _startProgram(_strReferenceDatabase, pastrSql)
+    End Function
+#End Region
 
 #Region "Answering dialogs"
     Public Function Find(Of T As Control)(ByVal poParent As Control, ByVal pfnMatch As Func(Of T, Boolean)) As T
