@@ -195,7 +195,7 @@ Public Class frmFlowRateVerificationPMc
 
         Try
 
-            pstrParameterCode = poTransaction.TransactionElements(clsFieldComponent.FieldDefinitions.ParameterCode).Value
+            pstrParameterCode = poTransaction.FindField(clsFieldComponent.FieldDefinitions.ParameterCode).Value
 
             ' Any other code, including an empty one, turns the whole transaction into an error
             ' and discards the base validation state.

@@ -165,12 +165,13 @@ Public Class frmMain
     Private Sub mnuNewTransaction_Click(sender As Object, e As EventArgs) Handles mnuNewTransaction.Click, btnNewTransaction.Click
         Dim oForm As frmTransactionBase = Nothing
 
-        If frmNewTransaction.ShowDialog(oForm) = DialogResult.OK Then
-            oForm.DialogMode = FieldActions.Add
-            If oForm.ShowDialog() = DialogResult.OK Then
-                _addTransactionRow(oForm, False)
-                _storeLastAssessmentDate(oForm.Transaction)
-            End If
+        Using oPicker As New frmNewTransaction
+            If oPicker.ShowDialog(oForm) <> DialogResult.OK Then Return
+        End Using
+        oForm.DialogMode = FieldActions.Add
+        If oForm.ShowDialog() = DialogResult.OK Then
+            _addTransactionRow(oForm, False)
+            _storeLastAssessmentDate(oForm.Transaction)
         End If
     End Sub
 

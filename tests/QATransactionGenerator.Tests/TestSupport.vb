@@ -90,11 +90,11 @@ Public Module TestSupport
                      QATransactionGenerator.My.MyProject.Forms.frmMain = Nothing
                  End If
              End Sub)
-        File.Delete(strDatabase)
         If pstrTemplate Is Nothing Then
+            File.Delete(strDatabase)
             ExecuteSql(File.ReadAllText(Path.Combine(ProgramFolder, "QATransactionGenerator.sql")))
-        Else
-            File.Copy(pstrTemplate, strDatabase)
+        ElseIf pstrTemplate <> strDatabase Then
+            File.Copy(pstrTemplate, strDatabase, True)
         End If
         For Each strSql As String In pastrSql
             ExecuteSql(strSql)
@@ -104,6 +104,32 @@ Public Module TestSupport
                  _oMain.Show()
              End Sub)
         Return _oMain
+    End Function
+
+    ''' <summary>
+    ''' Closes the main window and starts it again on the same database, as a user restarting the
+    ''' program does.
+    ''' </summary>
+    Public Function RestartProgram() As frmMain
+        Return _startProgram(Path.Combine(ProgramFolder, "QATransactionGenerator.db"), {})
+    End Function
+
+    ''' <summary>
+    ''' Valid input for a 1-Point QC entry at the stand-in site's first site.
+    ''' </summary>
+    Public ReadOnly OnePointQC() As String = {"ActionIndicator=I", "PerformingAgency=0901", "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "AssessmentDate=20261201", "ParameterCode=42101", "POC=1", "MonitorMethodCode=054", "ReportedUnit=007", "MonitorConcentration=1.5", "AssessmentConcentration=1.48"}
+
+    ''' <summary>
+    ''' Adds an entry through New Transaction: the picker's button, then the entry form with
+    ''' pastrValues, accepted with OK.
+    ''' </summary>
+    Public Function AddEntry(ByVal poMain As frmMain, ByVal pstrButton As String, ByVal ParamArray pastrValues() As String) As ucTransaction
+        OnUi(Sub() poMain.btnNewTransaction.PerformClick(), Pick(pstrButton), Enter("OK", pastrValues))
+        Return Rows(poMain).Last()
+    End Function
+
+    Public Function Delimited(ByVal poRow As ucTransaction) As String
+        Return OnUi(Function() poRow.Transaction.asDelimitedTransaction("|"))
     End Function
 
     Public Sub ExecuteSql(ByVal pstrSql As String)
@@ -151,7 +177,10 @@ Public Module TestSupport
         Dim nPort As Integer = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
         oListener.Stop()
         Dim oServer As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 " & nPort & " --directory " & strSite) With {.UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not oServer.HasExited Then oServer.Kill()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                              If Not oServer.HasExited Then oServer.Kill()
+                                                              Directory.Delete(strSite, True)
+                                                          End Sub
         clsCheckForUpdates.BaseURL = "http://127.0.0.1:" & nPort & "/"
         For i As Integer = 1 To 100
             Try
