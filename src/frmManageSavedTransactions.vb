@@ -79,9 +79,10 @@ Public Class frmManageSavedTransactions
 
         dcDesc.Width = 700
         dcActive.Width = 50
-        ' The key column is hidden by zero width but must stay in the grid, because the selection
-        ' handler reads the key from column 2.
-        dcKey.Width = 0
+        ' The key column is hidden by the narrowest width a column may have (a smaller width is
+        ' refused by Mono), but must stay in the grid, because the selection handler reads the key
+        ' from column 2.
+        dcKey.Width = dcKey.MinimumWidth
 
         dgSavedTransactions.ReadOnly = True
         dgSavedTransactions.SelectionMode = DataGridViewSelectionMode.FullRowSelect

@@ -133,7 +133,7 @@ Public Class frmPbAnalysisAudit
         If Me.DialogMode = clsFieldComponent.FieldActions.Add Then
             ' A new record starts with the last saved assessment date; editing keeps the stored
             ' date.
-            _oAssessmentDate.Field.Text = frmMain.SystemSettings.LastAssessmentDate
+            CType(_oAssessmentDate.Field, DateTimePicker).Value = frmMain.SystemSettings.LastAssessmentDate
         End If
     End Sub
 

@@ -38,18 +38,22 @@ Public Module TestSupport
 
     ''' <summary>
     ''' Runs pAction on the UI thread and waits for it. Each modal dialog it opens is handed in turn
-    ''' to the next of pDialogs, which must answer it.
+    ''' to the next of pDialogs, which must answer it; an answer may open the next dialog itself.
     ''' </summary>
     Public Sub OnUi(ByVal pAction As Action, ByVal ParamArray pDialogs() As Action(Of Form))
         Dim oRunning As IAsyncResult = Invoker().BeginInvoke(pAction)
+        Dim lstAnswers As New List(Of IAsyncResult)
         Dim oLast As Form = Nothing
 
         For Each pDialog As Action(Of Form) In pDialogs
             Dim oDialog As Form = _waitForDialog(oRunning, oLast)
-            Invoker().Invoke(pDialog, oDialog)
+            lstAnswers.Add(Invoker().BeginInvoke(pDialog, oDialog))
             oLast = oDialog
         Next
         Invoker().EndInvoke(oRunning)
+        For Each oAnswer As IAsyncResult In lstAnswers
+            Invoker().EndInvoke(oAnswer)
+        Next
     End Sub
 
     Public Function OnUi(Of T)(ByVal pFunction As Func(Of T)) As T
@@ -267,6 +271,7 @@ Public Module TestSupport
 
 #Region "Entry forms"
     Public Function Fields(ByVal poForm As frmTransactionBase) As List(Of clsFieldComponent)
+        poForm.Transaction.ToString()
         Return CType(GetType(frmTransactionBase).GetField("_lstFields", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(poForm), List(Of clsFieldComponent))
     End Function
 

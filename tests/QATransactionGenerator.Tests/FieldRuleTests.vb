@@ -1,0 +1,39 @@
+''' <summary>
+''' The rules of the action indicator and the assessment concentration fields.
+''' </summary>
+Public Class FieldRuleTests
+    <Fact>
+    Public Sub TheChosenActionCodeDecidesWhetherItsDependentFieldsAreRequired()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        Dim lstRequired As New List(Of Boolean)
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnAmbientAirProtocolGasVerification"),
+             Sub(f)
+                 Dim oConcentration As clsFieldComponent = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AssessmentConcentration)
+                 Fill(CType(f, frmTransactionBase), "ActionIndicator=I")
+                 lstRequired.Add(CBool(oConcentration.Required))
+                 Fill(CType(f, frmTransactionBase), "ActionIndicator=D")
+                 lstRequired.Add(CBool(oConcentration.Required))
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal({True, False}, lstRequired)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownActionCodeAndAConcentrationThatIsNoNumberAreRejected()
+        StartProgramWithReferenceData()
+        Dim strMessage As String = ""
+
+        Dim enState As frmTransactionBase.ValidationStates = OnUi(Function()
+                                                                       Dim oForm As New frmAmbientAirProtocol
+                                                                       For Each strValue As String In {"TransactionType=QA", "ActionIndicator=X", "AssessmentType=AA-PGVP", "ProducerID=EX01", "CylinderID=1001", "ParameterCode=42101", "AssessmentDate=20261201", "AssessmentNumber=1", "ReportedUnit=007", "CylinderCertifiedConcentration=50", "AssessmentConcentration=4x"}
+                                                                           Dim astrParts() As String = strValue.Split("="c)
+                                                                           oForm.Transaction.Add(CType([Enum].Parse(GetType(clsFieldComponent.FieldDefinitions), astrParts(0)), clsFieldComponent.FieldDefinitions), astrParts(1), "")
+                                                                       Next
+                                                                       Return oForm.ValidateTransaction(strMessage, oForm.Transaction)
+                                                                   End Function)
+        Assert.Equal(frmTransactionBase.ValidationStates.enError, enState)
+        Assert.Contains("Action Indicator [X] is not valid", strMessage)
+        Assert.Contains("Assessment Concentration [4x] is not a number", strMessage)
+    End Sub
+End Class
