@@ -162,13 +162,11 @@ Public Class frmTransactionBase
             Dim nHeight As Integer = cnstStateButtonSize
             For i As Integer = 0 To lstRow.Count - 1
                 Dim oField As clsFieldComponent = lstRow(i)
-                If i = 0 Then
-                    oField.FieldLabel.Width = cnstLabelWidth
-                Else
-                    oField.FieldLabel.Width = oField.FieldLabel.PreferredWidth
-                End If
+                ' Set apart from the label's own width, which an AutoSize label keeps to its text.
+                Dim nLabelWidth As Integer = If(i = 0, cnstLabelWidth, oField.FieldLabel.PreferredWidth)
+                oField.FieldLabel.Width = nLabelWidth
                 oField.FieldLabel.Location = New Point(nLeft, nTop + 4)
-                nLeft = oField.FieldLabel.Right + 4
+                nLeft += nLabelWidth + 4
                 If lstRow.Count = 1 AndAlso oField.IsGrowable Then
                     oField.Width = Math.Max(oField.FieldWidthDefault, pnlFields.ClientSize.Width - nLeft - cnstStateButtonSize - 30)
                 End If
