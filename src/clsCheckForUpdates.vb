@@ -737,6 +737,8 @@ Public Class clsCheckForUpdates
         For Each oRefTable As clsAReferenceTable In _lstUpdateFiles
             If oRefTable.UpdateAvailable Then
                 Try
+                    ' Counted again, since CheckForUpdates1 leaves the index check's flag set on a
+                    ' file whose line count disagrees.
                     Dim astrLines() As String = File.ReadAllLines(oRefTable.DownloadName)
                     If Not oRefTable.CheckSumIsValid(CULng(astrLines.Length)) Then
                         Throw New InvalidDataException(astrLines.Length.ToString & " lines, the update site lists " & oRefTable.CheckSum.ToString)

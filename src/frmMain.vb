@@ -359,7 +359,7 @@ Public Class frmMain
             If Not lstKeys.Contains(dr("TransactionKey")) Then lstKeys.Add(dr("TransactionKey"))
         Next
         For Each strKey As String In lstKeys
-            Dim drElements() As DataRow = dt.Select("TransactionKey = '" & strKey.Replace("'", "''") & "'")
+            Dim drElements() As DataRow = dt.Rows.Cast(Of DataRow).Where(Function(dr) dr("TransactionKey") = strKey).ToArray()
             Dim dicValues As New Dictionary(Of FieldDefinitions, String)
             Dim oForm As frmTransactionBase = _newTransactionForm(drElements(0)("AssessmentType"))
 

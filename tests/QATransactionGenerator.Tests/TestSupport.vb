@@ -271,6 +271,7 @@ Public Module TestSupport
 
 #Region "Entry forms"
     Public Function Fields(ByVal poForm As frmTransactionBase) As List(Of clsFieldComponent)
+        ' Reading Transaction runs the form's set-up, which registers its fields.
         poForm.Transaction.ToString()
         Return CType(GetType(frmTransactionBase).GetField("_lstFields", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(poForm), List(Of clsFieldComponent))
     End Function
