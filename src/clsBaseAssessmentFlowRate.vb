@@ -31,7 +31,7 @@ Public Class clsBaseAssessmentFlowRate
     Public Overrides Function Value() As String
         ' Returns the Double's text rather than what was typed, so a value of 5.50 comes back as
         ' 5.5, formatted for the current culture.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
 
     ''' <summary>

@@ -65,11 +65,12 @@ Public Class clsBaseAssessmentMass
 
     End Sub
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' With one argument, a required field is valid only when that argument holds text, and a field
-    ''' that is not required is always valid. Any other count returns enError.
+    ''' that is not required is always valid; a valid value outside the limits gives enWarning. Any
+    ''' other count returns enError.
     ''' </summary>
     Public Overrides Function Validate(Optional ByVal poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
         Dim enResults As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
@@ -116,6 +117,8 @@ Public Class clsBaseAssessmentMass
 
             End If
         End If
+        ' A valid mass outside the level's limits is a warning on the field.
+        If enResults = frmTransactionBase.ValidationStates.enValid AndAlso Not _validateAgainstRange() Then enResults = frmTransactionBase.ValidationStates.enWarning
         Return enResults
 
 

@@ -44,7 +44,7 @@ Public Class clsBaseAuthoritativeStandardValue
     End Sub
     Public Overrides Function Value() As String
         ' Returns the Double's text, not the typed text, so a value of 5.50 comes back as 5.5.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' The value given to the constructor, or -1 when none was given.

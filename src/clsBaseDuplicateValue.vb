@@ -37,7 +37,7 @@ Public Class clsBaseDuplicateValue
     ''' Returns the text box's AsDouble result formatted with ToString, not the raw typed text.
     ''' </summary>
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' With no arguments this checks the on-screen text box. With arguments it checks the single

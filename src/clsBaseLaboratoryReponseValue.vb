@@ -39,7 +39,7 @@ Public Class clsBaseLaboratoryReponseValue
     ''' typed.
     ''' </summary>
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' Without arguments this tests the text box on screen. With arguments it tests only the one

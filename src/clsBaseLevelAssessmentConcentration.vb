@@ -332,11 +332,11 @@ Public Class clsBaseLevelAssessmentConcentration
                     '* message is added
                     '*************************************************************
                     If (strLevelMonitorConcentration.Length = 0 And strAssessmentConcentration.Length > 0) Then
-                        Me.ErrorMessage = Me.ErrorMessage + vbCrLf + "You entered a Monitor Concentration value but didn't enter an Assessment Concentration value"
+                        Me.ErrorMessage = Me.ErrorMessage + vbCrLf + "You entered an Assessment Concentration value but didn't enter a Monitor Concentration value"
                     End If
 
                     If (strLevelMonitorConcentration.Length > 0 And strAssessmentConcentration.Length = 0) Then
-                        Me.ErrorMessage = Me.ErrorMessage + vbCrLf + "You entered an Assessment Concentration value but didn't enter a Monitor Concentration value"
+                        Me.ErrorMessage = Me.ErrorMessage + vbCrLf + "You entered a Monitor Concentration value but didn't enter an Assessment Concentration value"
                     End If
                 Else
                     Me.ErrorMessage = vbCrLf & "*** Programming error Transaction cannot be validated-> [clsBaseLevelAssessmentConcentration->level->" & _nLevel.ToString & "] Invaid number of arguments passed to Validate function, expected 5 received " & poValidationArgs.ValidationArgElements.Count.ToString & " please contact the Agency Help Desk at: support@helpdesk.example" & vbCrLf

@@ -77,7 +77,7 @@ Public Class clsBaseLevelMonitorConcentration
     Public Overrides Function Value() As String
 
         ' The value comes from AsDouble, not from the raw text typed in the box.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
 
     End Function
 

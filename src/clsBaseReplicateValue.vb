@@ -37,7 +37,7 @@ Public Class clsBaseReplicateValue
     ''' original text.
     ''' </summary>
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' With no arguments the text box is tested. With arguments only the single supplied value is

@@ -57,7 +57,7 @@ Public Class clsBaseTransferStandardValue
     ''' Returns the AsDouble result of the text box formatted by ToString, not the typed text.
     ''' </summary>
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
 
     ''' <summary>

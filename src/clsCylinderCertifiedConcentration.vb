@@ -45,7 +45,7 @@ Public Class clsCylinderCertifiedConcentration
     Public Overrides Function Value() As String
         ' Returns AsDouble rendered by ToString rather than the raw text, so the value is not kept
         ' exactly as typed.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
 
     ''' <summary>

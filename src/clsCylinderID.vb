@@ -43,7 +43,7 @@ Public Class clsCylinderID
     Public Overrides Function Value() As String
         ' Like the concentration field, the ID is returned through AsDouble and ToString, not as
         ' the raw text typed.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
 
     ''' <summary>

@@ -249,7 +249,7 @@ Public Class clsBaseMonitorFlowRate
     Public Overrides Function Value() As String
         ' Double.ToString uses the current culture, so 16.5 can come out as "16,5" where the
         ' decimal separator is a comma.
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     Public Overrides Function Validate(Optional ByVal poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
         Dim mstrValue As String

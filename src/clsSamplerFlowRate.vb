@@ -36,7 +36,7 @@ Public Class clsSamplerFlowRate
     ''' </summary>
     Public Overrides Function Value() As String
 
-        Return _txb.AsDouble.ToString()
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
     ''' <summary>
     ''' Validates the Sampler Flow Rate entry.

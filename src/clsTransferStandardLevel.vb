@@ -25,7 +25,7 @@ Inherits clsFieldComponent
     ''' Returns the numeric value as text, so an entry of 3 yields "3".
     ''' </summary>
     Public Overrides Function Value() As String
-        Return _txb.AsDouble.ToString
+        Return If(_txb.TextWithoutSign.Length > 0, _txb.AsDouble.ToString, "")
     End Function
 
     Overrides Function Validate(Optional poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates

@@ -20,7 +20,7 @@ Public Class frmLabProficiencyTest
     Dim _oAssessmentNumber As New clsAssessmentNumber("1")
     Dim _oReportedUnit As New clsReportedUnit("", "", "", 1)
     Dim _oLaboratoryResponseValue1 As New clsBaseLaboratoryReponseValue(clsFieldComponent.FieldDefinitions.LaboratoryResponseValue1, 1, "")
-    Dim _oAssessmentMass1 As New clsBaseAssessmentMass(clsFieldComponent.FieldDefinitions.AssessmentMass1, 2, "")
+    Dim _oAssessmentMass1 As New clsBaseAssessmentMass(clsFieldComponent.FieldDefinitions.AssessmentMass1, 1, "")
     Public Overrides Sub SetControlOptions()
         Height = 400
         Width = 545

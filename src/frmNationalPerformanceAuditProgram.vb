@@ -412,7 +412,7 @@ Public Class frmNationalPerformanceAuditProgram
     End Sub
     ''' <summary>
     ''' Translates an NPAP type value for the old format's accuracy type. Only the exact values
-    ''' "NPAP-TTP" and "NPAP-BOA" are translated, to "TTP" and "BOA". Anything else returns an empty
+    ''' "TTP" and "BOA" that the NPAP Type field gives are translated, each to itself. Anything else returns an empty
     ''' string, including an empty value, a value with extra spaces, or any field other than
     ''' NPAPType.
     ''' </summary>
@@ -422,8 +422,8 @@ Public Class frmNationalPerformanceAuditProgram
         Dim strFieldValue = ""
 
         If penField = clsFieldComponent.FieldDefinitions.NPAPType Then
-            If pstrFieldValue = "NPAP-TTP" Then strFieldValue = "TTP"
-            If pstrFieldValue = "NPAP-BOA" Then strFieldValue = "BOA"
+            If pstrFieldValue = "TTP" Then strFieldValue = "TTP"
+            If pstrFieldValue = "BOA" Then strFieldValue = "BOA"
         End If
 
         Return strFieldValue

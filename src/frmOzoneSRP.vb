@@ -295,7 +295,7 @@ Partial Public Class frmOzoneSRP
 
     ''' <summary>
     ''' Combines the base validation with this form's own rules. The unit must match the parameter
-    ''' for "I" and "U", there must be at least one complete pair, and no pair may be half filled.
+    ''' for "I" and "U", an "I" must have at least one complete pair, and no pair may be half filled.
     ''' Error texts are appended to pstrMessage, and field objects get their FieldValidationStatus
     ''' set for display.
     ''' </summary>
@@ -411,7 +411,7 @@ Partial Public Class frmOzoneSRP
             ' set the filled half of a pair back to valid. Example: with only transfer value 3
             ' entered, all twenty value fields are first marked in error. Then transfer 3 is reset
             ' to valid while authoritative 3 stays in error.
-            If Not bGot1 Then
+            If strActionIndicator = "I" And Not bGot1 Then
                 enValidationStatus = ValidationStates.enError
                 ' Starts with a line break, like the pair messages below, so each error text
                 ' begins on its own line.

@@ -27,7 +27,7 @@ Public Class TransactionFileTests
              Insert Into TransactionElements Values ('T1', 'E1', 'TransactionType', 'QA'), ('T1', 'E2', 'ActionIndicator', 'I'),
                  ('T1', 'E3', 'StateCodeTribalIndicator', '03'), ('T1', 'E4', 'CountyCodeTribalCode', '001'), ('T1', 'E5', 'SiteNumber', '0001'),
                  ('T1', 'E6', 'ParameterCode', '42101'), ('T1', 'E7', 'POC', '1'), ('T1', 'E8', 'AssessmentDate', '20261201'),
-                 ('T1', 'E9', 'AssessmentNumber', '2'), ('T1', 'E10', 'NPAPType', 'NPAP-TTP'), ('T1', 'E11', 'MonitorMethodCode', '054'),
+                 ('T1', 'E9', 'AssessmentNumber', '2'), ('T1', 'E10', 'NPAPType', 'TTP'), ('T1', 'E11', 'MonitorMethodCode', '054'),
                  ('T1', 'E12', 'ReportedUnit', '007'), ('T1', 'E13', 'Level1MonitorConcentration', '0.04'), ('T1', 'E14', 'Level1AssessmentConcentration', '0.041');")
         Dim oMain As frmMain = RestartProgram()
         Dim strFile As String = Path.GetTempFileName()

@@ -1,0 +1,54 @@
+''' <summary>
+''' The entry forms' own rules, run on what the user entered in the form.
+''' </summary>
+Public Class FormRuleTests
+    Private ReadOnly _astrOzoneSRP() As String = {"VerificationType=STANDARD", "PerformingAgency=0901", "PQAO=0901", "ParameterCode=44201", "AuthoritativeStandardID=SRP11", "AuthoritativeStandardLevel=1", "TransferStandardID=TS-0042", "TransferStandardLevel=1", "AssessmentDate=20261201", "ReportedUnit=007"}
+
+    <Fact>
+    Public Sub AnEmptyRequiredNumberIsPublishedEmptyAndRejected()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oRow As ucTransaction = AddEntry(oMain, "btn1PointQualityControl", OnePointQC.Where(Function(v) Not v.StartsWith("MonitorConcentration")).ToArray())
+        Assert.Equal(frmTransactionBase.ValidationStates.enError, OnUi(Function() oRow.Status))
+        Assert.Contains("Monitor Concentration is Required", CType(oRow.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.EndsWith("|007||1.48|", Delimited(oRow))
+    End Sub
+
+    <Fact>
+    Public Sub ADuplicateWithNoValueIsAnError()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oRow As ucTransaction = AddEntry(oMain, "btnDuplicate", "ActionIndicator=I", "PerformingAgency=0901", "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "AssessmentDate=20261201", "ParameterCode=88101", "POC=1", "MonitorMethodCode=145", "ReportedUnit=105")
+        Assert.Equal(frmTransactionBase.ValidationStates.enError, OnUi(Function() oRow.Status))
+        Assert.Contains("You must enter at least One (1) Duplicate Value", CType(oRow.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.EndsWith("|105||||||", Delimited(oRow))
+    End Sub
+
+    <Fact>
+    Public Sub AnOzoneSRPInsertNeedsACompletePairAndAnUpdateWithPairsIsValid()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oInsert As ucTransaction = AddEntry(oMain, "btnOzoneSRP", _astrOzoneSRP.Concat({"ActionIndicator=I"}).ToArray())
+        Dim oUpdate As ucTransaction = AddEntry(oMain, "btnOzoneSRP", _astrOzoneSRP.Concat({"ActionIndicator=U", "TransferStandardvalue1=0.05", "AuthoritativeStandardValue1=0.049", "TransferStandardvalue2=0.07", "AuthoritativeStandardValue2=0.069"}).ToArray())
+        Assert.Equal(frmTransactionBase.ValidationStates.enError, OnUi(Function() oInsert.Status))
+        Assert.Contains("You must enter at least 1 (One) Transfer Standard", CType(oInsert.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.Equal(frmTransactionBase.ValidationStates.enValid, OnUi(Function() oUpdate.Status))
+    End Sub
+
+    <Fact>
+    Public Sub APbMassOutsideItsLevelsLimitsWarnsOnTheField()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        Dim lstStates As New List(Of frmTransactionBase.ValidationStates)
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnleadAnalysisAudit"),
+             Sub(f)
+                 Dim oMass As clsFieldComponent = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AssessmentMass1)
+                 Fill(CType(f, frmTransactionBase), "ActionIndicator=I", "ParameterCode=14129", "AssessmentDate=20261201", "AssessmentMass1=0.05")
+                 lstStates.Add(oMass.FieldValidationStatus)
+                 Fill(CType(f, frmTransactionBase), "AssessmentMass1=0.2")
+                 lstStates.Add(oMass.FieldValidationStatus)
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal({frmTransactionBase.ValidationStates.enValid, frmTransactionBase.ValidationStates.enWarning}, lstStates.ToArray())
+    End Sub
+End Class
