@@ -375,7 +375,18 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuManageSavedTransactions_Click(sender As Object, e As EventArgs) Handles mnuManageSavedTransactions.Click
+        Dim oQuery As New clsQuery
+
         frmManageSavedTransactions.ShowDialog()
+        ' A list whose set was deleted there is saved as a new set.
+        If _strSavedTransactionKey.Length > 0 Then
+            Using oCommand As New SQLiteCommand("Select Count(*) From SavedTransactions Where SavedTransactionKey = @SavedTransactionKey", oQuery.DBConnection)
+                oCommand.Parameters.AddWithValue("@SavedTransactionKey", _strSavedTransactionKey)
+                oQuery.DBConnection.Open()
+                If CLng(oCommand.ExecuteScalar()) = 0 Then _strSavedTransactionKey = ""
+                oQuery.DBConnection.Close()
+            End Using
+        End If
         _loadSavedTransactionList()
     End Sub
 #End Region
@@ -484,11 +495,13 @@ Public Class frmMain
             MsgBox("The update site [" & clsCheckForUpdates.BaseURL & "] could not be reached", MsgBoxStyle.Exclamation, "Check For Updates")
             Return
         End If
-        If lstUpdated.Count > 0 Then
-            MsgBox("These reference tables were updated:" & vbCrLf & String.Join(vbCrLf, lstUpdated.Select(Function(t) t.DisplayName)), MsgBoxStyle.Information, "Check For Updates")
-        Else
-            MsgBox("All reference tables are current", MsgBoxStyle.Information, "Check For Updates")
-        End If
+        ' A table still marked UpdateAvailable was not loaded.
+        Dim lstNotLoaded As List(Of clsAReferenceTable) = oUpdates.UpdateList.Where(Function(t) t.UpdateAvailable).ToList()
+        Dim strMessage As String = ""
+        If lstUpdated.Count > 0 Then strMessage = "These reference tables were updated:" & vbCrLf & String.Join(vbCrLf, lstUpdated.Select(Function(t) t.DisplayName)) & vbCrLf & vbCrLf
+        If lstNotLoaded.Count > 0 Then strMessage &= "These reference tables could not be loaded (see the log):" & vbCrLf & String.Join(vbCrLf, lstNotLoaded.Select(Function(t) t.DisplayName))
+        If strMessage.Length = 0 Then strMessage = "All reference tables are current"
+        MsgBox(strMessage.TrimEnd(), If(lstNotLoaded.Count > 0, MsgBoxStyle.Exclamation, MsgBoxStyle.Information), "Check For Updates")
 
         If oVersion.NewVersion.Length > 0 AndAlso oVersion.VersionState = clsVersion.VersionStates.Available AndAlso
            oVersion.CompareVersion(New clsVersion(oVersion.NewVersion)) = clsVersion.VersionComparisons.GreaterThan Then

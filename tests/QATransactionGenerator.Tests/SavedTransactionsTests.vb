@@ -57,4 +57,17 @@ Public Class SavedTransactionsTests
         Assert.Equal("Archived checks|N", QueryValue("Select Description || '|' || Active From SavedTransactions"))
         Assert.Equal(0, OnUi(Function() oMain.cmbSavedTransactions.Items.Count))
     End Sub
+
+    <Fact>
+    Public Sub AListWhoseSetWasDeletedIsSavedAsANewSet()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        AddEntry(oMain, "btn1PointQualityControl", OnePointQC)
+        OnUi(Function() oMain.SaveTransactions("Old checks"))
+
+        OnUi(Sub() oMain.mnuManageSavedTransactions.PerformClick(), Sub(f) ClickButton(f, "Delete"), Answer("Yes"), Sub(f) ClickButton(f, "Close"))
+        OnUi(Function() oMain.SaveTransactions("New checks"))
+
+        Assert.Equal("New checks", QueryValue("Select Group_Concat(Description) From SavedTransactions"))
+        Assert.Equal(1L, QueryValue("Select Count(*) From Transactions T Join SavedTransactions S On S.SavedTransactionKey = T.SavedTransactionKey"))
+    End Sub
 End Class

@@ -25,7 +25,7 @@ Public Class UpdateTests
 
         Dim lstTexts As List(Of String) = CheckForUpdates(oMain, 1, False)
         Assert.Contains("Action Indicators", lstTexts(0))
-        Assert.DoesNotContain("Monitors", lstTexts(0))
+        Assert.EndsWith("could not be loaded (see the log):" & vbCrLf & "Monitors", lstTexts(0))
         Assert.Equal("09", QueryValue("Select Group_Concat(State_Code) From Monitors"))
         Assert.Equal(0L, QueryValue("Select Count(*) From LastUpdated Where ReferenceTable = 'Monitors'"))
     End Sub
