@@ -19,7 +19,7 @@ Public Class frmTransactionBase
         enError = 3
     End Enum
 
-    Private Const cnstLabelWidth As Integer = 210
+    Private Const cnstMargin As Integer = 4
     Private Const cnstStateButtonSize As Integer = 22
 
     Private _oTransaction As New clsATransaction
@@ -152,30 +152,41 @@ Public Class frmTransactionBase
     End Sub
 
     ''' <summary>
-    ''' Places the rows top to bottom. A field alone on its row that may grow takes the width left
-    ''' beside its label.
+    ''' Places the rows top to bottom in the form's own size. The label column is as wide as the
+    ''' widest first label, a field alone on its row that may grow takes the width left beside it,
+    ''' and the gap between rows shrinks, down to none, so that all rows fit the height.
     ''' </summary>
     Private Sub _layoutFields()
-        Dim nTop As Integer = 8 + pnlFields.AutoScrollPosition.Y
+        Dim nLabelWidth As Integer = 0
+        Dim nRowsHeight As Integer = 0
+        Dim nGap As Integer = 6
+
         For Each lstRow As List(Of clsFieldComponent) In _lstRows
-            Dim nLeft As Integer = 8
+            nLabelWidth = Math.Max(nLabelWidth, lstRow(0).FieldLabel.PreferredWidth)
+            nRowsHeight += lstRow.Max(Function(f) Math.Max(f.Field.Height, cnstStateButtonSize))
+        Next
+        If _lstRows.Count > 0 Then nGap = Math.Max(0, Math.Min(nGap, (pnlFields.Height - 2 * cnstMargin - nRowsHeight) \ _lstRows.Count))
+
+        Dim nTop As Integer = cnstMargin + pnlFields.AutoScrollPosition.Y
+        For Each lstRow As List(Of clsFieldComponent) In _lstRows
+            Dim nLeft As Integer = cnstMargin
             Dim nHeight As Integer = cnstStateButtonSize
             For i As Integer = 0 To lstRow.Count - 1
                 Dim oField As clsFieldComponent = lstRow(i)
                 ' Set apart from the label's own width, which an AutoSize label keeps to its text.
-                Dim nLabelWidth As Integer = If(i = 0, cnstLabelWidth, oField.FieldLabel.PreferredWidth)
-                oField.FieldLabel.Width = nLabelWidth
+                Dim nWidth As Integer = If(i = 0, nLabelWidth, oField.FieldLabel.PreferredWidth)
+                oField.FieldLabel.Width = nWidth
                 oField.FieldLabel.Location = New Point(nLeft, nTop + 4)
-                nLeft += nLabelWidth + 4
+                nLeft += nWidth + 2
                 If lstRow.Count = 1 AndAlso oField.IsGrowable Then
-                    oField.Width = Math.Max(oField.FieldWidthDefault, pnlFields.ClientSize.Width - nLeft - cnstStateButtonSize - 30)
+                    oField.Width = pnlFields.Width - nLeft - 2 - cnstStateButtonSize - cnstMargin
                 End If
                 oField.Field.Location = New Point(nLeft, nTop)
-                oField.FieldStateButton.SetBounds(oField.Field.Right + 4, nTop, cnstStateButtonSize, cnstStateButtonSize)
-                nLeft = oField.FieldStateButton.Right + 16
+                oField.FieldStateButton.SetBounds(oField.Field.Right + 2, nTop, cnstStateButtonSize, cnstStateButtonSize)
+                nLeft = oField.FieldStateButton.Right + cnstMargin
                 nHeight = Math.Max(nHeight, oField.Field.Height)
             Next
-            nTop += nHeight + 6
+            nTop += nHeight + nGap
         Next
     End Sub
 

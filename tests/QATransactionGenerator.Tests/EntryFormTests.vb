@@ -39,4 +39,27 @@ Public Class EntryFormTests
             Assert.Equal(astrParts(1), oRow.Transaction.FindField(CType([Enum].Parse(GetType(clsFieldComponent.FieldDefinitions), astrParts(0)), clsFieldComponent.FieldDefinitions)).Value)
         Next
     End Sub
+
+    <Fact>
+    Public Sub SearchingADropDownNarrowsItsListAndChoosesThePickedEntry()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        Dim oAgency As clsFieldComponent = Nothing
+        Dim nFound As Integer
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btn1PointQualityControl"),
+             Sub(f)
+                 oAgency = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.PerformingAgency)
+                 Find(Of Button)(oAgency.Field, Function(b) b.Text = "...").PerformClick()
+             End Sub,
+             Sub(f)
+                 Dim lbFound As ListBox = Find(Of ListBox)(f, Function(l) True)
+                 Find(Of TextBox)(f, Function(t) t.Name = "txbFind").Text = "ashford"
+                 ClickButton(f, "Find")
+                 nFound = lbFound.Items.Count
+                 lbFound.SelectedIndex = 0
+                 ClickButton(f, "OK")
+             End Sub, Sub(f) ClickButton(f, "Cancel"))
+        Assert.Equal(1, nFound)
+        Assert.Equal("0902", OnUi(Function() oAgency.Value()))
+    End Sub
 End Class
