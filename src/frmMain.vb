@@ -375,11 +375,10 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuManageSavedTransactions_Click(sender As Object, e As EventArgs) Handles mnuManageSavedTransactions.Click
-        Dim oQuery As New clsQuery
-
         frmManageSavedTransactions.ShowDialog()
         ' A list whose set was deleted there is saved as a new set.
         If _strSavedTransactionKey.Length > 0 Then
+            Dim oQuery As New clsQuery
             Using oCommand As New SQLiteCommand("Select Count(*) From SavedTransactions Where SavedTransactionKey = @SavedTransactionKey", oQuery.DBConnection)
                 oCommand.Parameters.AddWithValue("@SavedTransactionKey", _strSavedTransactionKey)
                 oQuery.DBConnection.Open()
@@ -497,11 +496,11 @@ Public Class frmMain
         End If
         ' A table still marked UpdateAvailable was not loaded.
         Dim lstNotLoaded As List(Of clsAReferenceTable) = oUpdates.UpdateList.Where(Function(t) t.UpdateAvailable).ToList()
-        Dim strMessage As String = ""
-        If lstUpdated.Count > 0 Then strMessage = "These reference tables were updated:" & vbCrLf & String.Join(vbCrLf, lstUpdated.Select(Function(t) t.DisplayName)) & vbCrLf & vbCrLf
-        If lstNotLoaded.Count > 0 Then strMessage &= "These reference tables could not be loaded (see the log):" & vbCrLf & String.Join(vbCrLf, lstNotLoaded.Select(Function(t) t.DisplayName))
-        If strMessage.Length = 0 Then strMessage = "All reference tables are current"
-        MsgBox(strMessage.TrimEnd(), If(lstNotLoaded.Count > 0, MsgBoxStyle.Exclamation, MsgBoxStyle.Information), "Check For Updates")
+        Dim lstParts As New List(Of String)
+        If lstUpdated.Count > 0 Then lstParts.Add("These reference tables were updated:" & vbCrLf & String.Join(vbCrLf, lstUpdated.Select(Function(t) t.DisplayName)))
+        If lstNotLoaded.Count > 0 Then lstParts.Add("These reference tables could not be loaded (see the log):" & vbCrLf & String.Join(vbCrLf, lstNotLoaded.Select(Function(t) t.DisplayName)))
+        If lstParts.Count = 0 Then lstParts.Add("All reference tables are current")
+        MsgBox(String.Join(vbCrLf & vbCrLf, lstParts), If(lstNotLoaded.Count > 0, MsgBoxStyle.Exclamation, MsgBoxStyle.Information), "Check For Updates")
 
         If oVersion.NewVersion.Length > 0 AndAlso oVersion.VersionState = clsVersion.VersionStates.Available AndAlso
            oVersion.CompareVersion(New clsVersion(oVersion.NewVersion)) = clsVersion.VersionComparisons.GreaterThan Then

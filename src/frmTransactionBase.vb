@@ -163,14 +163,13 @@ Public Class frmTransactionBase
 
         For Each lstRow As List(Of clsFieldComponent) In _lstRows
             nLabelWidth = Math.Max(nLabelWidth, lstRow(0).FieldLabel.PreferredWidth)
-            nRowsHeight += lstRow.Max(Function(f) Math.Max(f.Field.Height, cnstStateButtonSize))
+            nRowsHeight += _rowHeight(lstRow)
         Next
         If _lstRows.Count > 0 Then nGap = Math.Max(0, Math.Min(nGap, (pnlFields.Height - 2 * cnstMargin - nRowsHeight) \ _lstRows.Count))
 
         Dim nTop As Integer = cnstMargin + pnlFields.AutoScrollPosition.Y
         For Each lstRow As List(Of clsFieldComponent) In _lstRows
             Dim nLeft As Integer = cnstMargin
-            Dim nHeight As Integer = cnstStateButtonSize
             For i As Integer = 0 To lstRow.Count - 1
                 Dim oField As clsFieldComponent = lstRow(i)
                 ' Set apart from the label's own width, which an AutoSize label keeps to its text.
@@ -184,11 +183,14 @@ Public Class frmTransactionBase
                 oField.Field.Location = New Point(nLeft, nTop)
                 oField.FieldStateButton.SetBounds(oField.Field.Right + 2, nTop, cnstStateButtonSize, cnstStateButtonSize)
                 nLeft = oField.FieldStateButton.Right + cnstMargin
-                nHeight = Math.Max(nHeight, oField.Field.Height)
             Next
-            nTop += nHeight + nGap
+            nTop += _rowHeight(lstRow) + nGap
         Next
     End Sub
+
+    Private Function _rowHeight(ByVal plstRow As List(Of clsFieldComponent)) As Integer
+        Return plstRow.Max(Function(f) Math.Max(f.Field.Height, cnstStateButtonSize))
+    End Function
 
     Private Sub pnlFields_Resize(sender As Object, e As EventArgs) Handles pnlFields.Resize
         _layoutFields()
