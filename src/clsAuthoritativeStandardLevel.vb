@@ -85,6 +85,7 @@ Public Class clsAuthoritativeStandardLevel
         Catch ex As Exception
         End Try
       Else
+        vnsResult = frmTransactionBase.ValidationStates.enError
         Me.ErrorMessage = "*** Programming error Transaction cannot be validated-> [clsAuthoritativeStandardLevel] Invaid number of arguments passed to Validate function, expected 1 received " & poValidationArgs.ValidationArgElements.Count.ToString & " please contact Support Desk at: support@helpdesk.example"
       End If
 

@@ -17,7 +17,10 @@ Public Class clsBaseAssessmentMass
     ''' </summary>
     ''' <remarks></remarks>
     Private _strParameterCode As String = ""
-    Private _strAssessmentDate As String = ""
+    ''' <summary>
+    ''' Starts at the date the assessment date field starts with, which raises no change of its own.
+    ''' </summary>
+    Private _strAssessmentDate As String = clsDate.AsString(frmMain.SystemSettings.LastAssessmentDate)
     Private _strDefaultMessage As String = ""
     Private _strInfoMessage As String = ""
 

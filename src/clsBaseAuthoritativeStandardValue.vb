@@ -55,8 +55,8 @@ Public Class clsBaseAuthoritativeStandardValue
         End Get
     End Property
     ''' <summary>
-    ''' With one argument, only a non-empty first argument makes the result enValid. Otherwise it
-    ''' stays enError, and the required message is set only when Required.
+    ''' With one argument, a non-empty first argument makes the result enValid, and so does an
+    ''' empty one when the field is not Required; an empty required field gets the required message.
     ''' </summary>
     Public Overrides Function Validate(Optional ByVal poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
         Dim enResults As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
@@ -64,7 +64,7 @@ Public Class clsBaseAuthoritativeStandardValue
             '-- No validation arguments passed, determine if object is empty
             If _txb.IsEmpty = False Then
                 enResults = frmTransactionBase.ValidationStates.enValid
-                ValidMessage = "Authoritative Standard Value " + _nLevel.ToString + " is Valid"
+                ValidMessage = "Authoritative Standard Value " + If(_nLevel = -1, "", _nLevel.ToString) + " is Valid"
                 FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
             Else
                 If Me.Required = True Then
@@ -91,6 +91,8 @@ Public Class clsBaseAuthoritativeStandardValue
                         If CBool(Me.Required) Then
                             enResults = frmTransactionBase.ValidationStates.enError
                             ErrorMessage = RequiredMessage
+                        Else
+                            enResults = frmTransactionBase.ValidationStates.enValid
                         End If
                     End If
                 Catch ex As Exception

@@ -309,9 +309,9 @@ Public Class clsBaseLevelAssessmentConcentration
                                 nResult = frmTransactionBase.ValidationStates.enValid
                             End If
                         Catch ex As Exception
-                            '---------------------------------------
-                            '- Do nothing
-                            '----------------------------------------
+                            _dLowerLimit = -999999
+                            _dUpperLimit = 999999
+                            Me.ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
                         End Try
                     Else
                         If (Me.Required()) Then

@@ -197,8 +197,7 @@ Public Class clsBaseMonitorMethodCode
                 End If
             End If
         Else
-            ' Any exception in this branch is swallowed, so the result stays enError with whatever
-            ' message was set before the failure.
+            ' Any exception in this branch leaves the result at enError with a message naming it.
             Try
                 'Code to execute when the validate function is called
                 If poValidationArgs.ValidationArgElements.Count = 2 Then
@@ -247,6 +246,7 @@ Public Class clsBaseMonitorMethodCode
                     ErrorMessage = "*** Programming error Transaction cannot be validated-> [clsBaseMonitorMethodCode] Invaid number of arguments passed to Validate function, expected 2 received " & poValidationArgs.ValidationArgElements.Count.ToString & " please contact the Help Desk at: helpdesk@support.example"
                 End If
             Catch ex As Exception
+                ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
             End Try
         End If
         Return enValidationStatus

@@ -1,5 +1,6 @@
 ''' <summary>
-''' The rules of the action indicator and the assessment concentration fields.
+''' The rules of the action indicator, the assessment concentration and the authoritative standard
+''' value fields.
 ''' </summary>
 Public Class FieldRuleTests
     <Fact>
@@ -17,6 +18,24 @@ Public Class FieldRuleTests
                  ClickButton(f, "Cancel")
              End Sub)
         Assert.Equal({True, False}, lstRequired)
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyAuthoritativeValueIsValidWhereTheActionCodeMakesItOptional()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        Dim enState As frmTransactionBase.ValidationStates
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnOzoneSRP"),
+             Sub(f)
+                 Dim oValue As clsFieldComponent = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AuthoritativeStandardValue1)
+                 Dim oArgs As New clsValidationArgs
+                 Fill(CType(f, frmTransactionBase), "ActionIndicator=U")
+                 ' The arguments the field builds for itself when the user leaves its box.
+                 oArgs.Add(oValue.FieldDefinition, oValue.Value)
+                 enState = oValue.Validate(oArgs)
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal(frmTransactionBase.ValidationStates.enValid, enState)
     End Sub
 
     <Fact>

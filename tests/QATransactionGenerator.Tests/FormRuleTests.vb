@@ -11,6 +11,7 @@ Public Class FormRuleTests
         Dim oRow As ucTransaction = AddEntry(oMain, "btn1PointQualityControl", OnePointQC.Where(Function(v) Not v.StartsWith("MonitorConcentration")).ToArray())
         Assert.Equal(frmTransactionBase.ValidationStates.enError, OnUi(Function() oRow.Status))
         Assert.Contains("Monitor Concentration is Required", CType(oRow.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.Contains("You entered an Assessment Concentration value but didn't enter a Monitor Concentration value", OnUi(Function() Fields(CType(oRow.TransactionForm, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AssessmentConcentration).ErrorMessage))
         Assert.EndsWith("|007||1.48|", Delimited(oRow))
     End Sub
 
@@ -43,12 +44,14 @@ Public Class FormRuleTests
         OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnleadAnalysisAudit"),
              Sub(f)
                  Dim oMass As clsFieldComponent = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AssessmentMass1)
-                 Fill(CType(f, frmTransactionBase), "ActionIndicator=I", "ParameterCode=14129", "AssessmentDate=20261201", "AssessmentMass1=0.05")
+                 Fill(CType(f, frmTransactionBase), "ActionIndicator=I", "ParameterCode=14129", "AssessmentMass1=0.2")
+                 lstStates.Add(oMass.FieldValidationStatus)
+                 Fill(CType(f, frmTransactionBase), "AssessmentDate=20261201", "AssessmentMass1=0.05")
                  lstStates.Add(oMass.FieldValidationStatus)
                  Fill(CType(f, frmTransactionBase), "AssessmentMass1=0.2")
                  lstStates.Add(oMass.FieldValidationStatus)
                  ClickButton(f, "Cancel")
              End Sub)
-        Assert.Equal({frmTransactionBase.ValidationStates.enValid, frmTransactionBase.ValidationStates.enWarning}, lstStates.ToArray())
+        Assert.Equal({frmTransactionBase.ValidationStates.enWarning, frmTransactionBase.ValidationStates.enValid, frmTransactionBase.ValidationStates.enWarning}, lstStates.ToArray())
     End Sub
 End Class
