@@ -99,6 +99,8 @@ Public Class clsBaseTransferStandardValue
                         If Me.Required Then
                             nValidationState = frmTransactionBase.ValidationStates.enError
                             ErrorMessage = RequiredMessage
+                        Else
+                            nValidationState = frmTransactionBase.ValidationStates.enValid
                         End If
                     End If
 

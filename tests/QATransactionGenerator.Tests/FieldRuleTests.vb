@@ -1,6 +1,6 @@
 ''' <summary>
-''' The rules of the action indicator, the assessment concentration and the authoritative standard
-''' value fields.
+''' The rules of the action indicator, the assessment concentration and the standard value
+''' fields.
 ''' </summary>
 Public Class FieldRuleTests
     <Fact>
@@ -21,21 +21,22 @@ Public Class FieldRuleTests
     End Sub
 
     <Fact>
-    Public Sub AnEmptyAuthoritativeValueIsValidWhereTheActionCodeMakesItOptional()
+    Public Sub AnEmptyStandardValueIsValidWhereTheActionCodeMakesItOptional()
         Dim oMain As frmMain = StartProgramWithReferenceData()
-        Dim enState As frmTransactionBase.ValidationStates
+        Dim lstStates As New List(Of frmTransactionBase.ValidationStates)
 
         OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnOzoneSRP"),
              Sub(f)
-                 Dim oValue As clsFieldComponent = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AuthoritativeStandardValue1)
-                 Dim oArgs As New clsValidationArgs
                  Fill(CType(f, frmTransactionBase), "ActionIndicator=U")
-                 ' The arguments the field builds for itself when the user leaves its box.
-                 oArgs.Add(oValue.FieldDefinition, oValue.Value)
-                 enState = oValue.Validate(oArgs)
+                 For Each oValue As clsFieldComponent In Fields(CType(f, frmTransactionBase)).Where(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.AuthoritativeStandardValue1 OrElse c.FieldDefinition = clsFieldComponent.FieldDefinitions.TransferStandardvalue1)
+                     Dim oArgs As New clsValidationArgs
+                     ' The arguments the field builds for itself when the user leaves its box.
+                     oArgs.Add(oValue.FieldDefinition, oValue.Value)
+                     lstStates.Add(oValue.Validate(oArgs))
+                 Next
                  ClickButton(f, "Cancel")
              End Sub)
-        Assert.Equal(frmTransactionBase.ValidationStates.enValid, enState)
+        Assert.Equal({frmTransactionBase.ValidationStates.enValid, frmTransactionBase.ValidationStates.enValid}, lstStates.ToArray())
     End Sub
 
     <Fact>
