@@ -210,8 +210,8 @@ Public Class clsCheckForUpdates
     Public Function CheckForUpdates(Optional ByRef pbProgress As ProgressBar = Nothing) As UpdateStates
         ' call update for qat software
         Dim strUpdateFile As String = "qat_update.txt"
-        ' Set False by any row whose name or count cannot be read, and by end of file. It is never
-        ' set back to True, so every row after a bad one is skipped.
+        ' Set True again for each row, and False by a row whose name or count cannot be read, so
+        ' only that row is skipped. End of file also sets it False.
         Dim bRetVal As Boolean = True ' ready for optimisim
         Dim oQAgUpdate As clsUpdateQAG
         Dim oQuery As clsQuery
@@ -289,6 +289,7 @@ Public Class clsCheckForUpdates
                             ' rows after it are never examined.
                             Try
                                 strLastUpdated = ""
+                                bRetVal = True
 
                                 ' Cleared for each row so one table's query result cannot be
                                 ' reused for the next.
@@ -431,6 +432,7 @@ Public Class clsCheckForUpdates
                                 Exit Do
                             End Try
                         Loop
+                        oParser.Close()
                     End If
                 End If
             Catch Ex As Exception
@@ -698,6 +700,7 @@ Public Class clsCheckForUpdates
         ' Read the first line which contains the date updated
 
         strLine = oParser.ReadFields()
+        oParser.Close()
         Dim dt As DateTime    ' temp date from text file only
 
         Try

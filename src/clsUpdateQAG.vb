@@ -136,6 +136,7 @@ Public Class clsUpdateQAG
                     Catch ex As Exception
 
                     End Try
+                    oTextFieldParser.Close()
 
                 Catch ex As Exception
 

@@ -35,6 +35,7 @@ Public Class clsWebFile
         Dim lFileSize As ULong
         Dim oArgs As New System.EventArgs
 
+        _strErrorMessage = ""
         Try
         Catch
         End Try
@@ -62,7 +63,13 @@ Public Class clsWebFile
         End Try
         ' VB array bounds are inclusive, so this buffer holds _nBlockSize + 1 bytes (1025).
         Dim buff(_nBlockSize) As Byte
-        Dim oFS As New FileStream(_strLocalFileName, FileMode.CreateNew)
+        Dim oFS As FileStream
+        Try
+            oFS = New FileStream(_strLocalFileName, FileMode.CreateNew)
+        Catch
+            oResp.Close()
+            Throw
+        End Try
         Dim obytesRead As Integer = 0
         Do
             Try
@@ -74,7 +81,10 @@ Public Class clsWebFile
                 ' argument, once per block read.
                 If Not _oDownloadingFile Is Nothing Then _oDownloadingFile.Invoke(lFileSize, oArgs)
             Catch ex As Exception
+                ' A failed read or write leaves a partial file: it is removed and 0 returned, so no
+                ' caller takes it for a download.
                 _strErrorMessage = ex.Message
+                lFileSize = 0
                 Exit Do
             End Try
         Loop
@@ -82,6 +92,7 @@ Public Class clsWebFile
         oResp.Close()
         oStrm.Close()
         oReq.Abort()
+        If _strErrorMessage.Length > 0 Then System.IO.File.Delete(_strLocalFileName)
         System.GC.Collect()
         Return lFileSize
     End Function
@@ -161,9 +172,9 @@ Public Class clsWebFile
             Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(strRequestUrl)
             req.Method = "GET"
 
-            Dim res As WebResponse = req.GetResponse()
-
-            nFileSize = Int(res.ContentLength / _nBlockSize)
+            Using res As WebResponse = req.GetResponse()
+                nFileSize = Int(res.ContentLength / _nBlockSize)
+            End Using
 
         Catch ex As Exception
 

@@ -19,12 +19,15 @@ Public Class UpdateTests
     Public Sub AFileWhoseLineCountDisagreesKeepsTheOldRowsAndAnEqualVersionIsNotOffered()
         ServeUpdateSite(Sub(strSite)
                             File.AppendAllText(Path.Combine(strSite, "MonitorsV4.txt"), "03|001|0001|44201|7|" & vbLf)
+                            ' An index row without its line count does not stop the rows after it.
+                            File.WriteAllText(Path.Combine(strSite, "qat_update.txt"), File.ReadAllText(Path.Combine(strSite, "qat_update.txt")).Replace("pqaosV4.txt|2026/12/01|3", "pqaosV4.txt|2026/12/01|"))
                             File.WriteAllText(Path.Combine(strSite, "QAGUpdate.txt"), "4.1.0|OPTIONAL|QAGUpdate.zip|QAG.zip|whatsnew.html|NO|4.1.0" & vbLf)
                         End Sub)
         Dim oMain As frmMain = StartProgram("Insert Into Monitors Values ('09', '009', '0009', '44201', '1', '');")
 
         Dim lstTexts As List(Of String) = CheckForUpdates(oMain, 1, False)
         Assert.Contains("Action Indicators", lstTexts(0))
+        Assert.Contains("Producer IDs", lstTexts(0))
         Assert.EndsWith("could not be loaded (see the log):" & vbCrLf & "Monitors", lstTexts(0))
         Assert.Equal("09", QueryValue("Select Group_Concat(State_Code) From Monitors"))
         Assert.Equal(0L, QueryValue("Select Count(*) From LastUpdated Where ReferenceTable = 'Monitors'"))
