@@ -224,14 +224,14 @@ Public Class clsParameterCode
                     If _strExcludeParameter.Length = 0 Then
                         frmMain.Log.LogInfo = "clsParameterCode.RestrictToObjects.TribalMode[True]._strLimitParameter.Length[" + _strLimitParameter.Length.ToString + "]" + _
                                               " _strExcludeParameter.Length[" + _strExcludeParameter.Length.ToString + "]"
-                        Query.SQLQuery = " Select SystemParameters.Parameter_Code"
-                        Query.SQLQuery += "      ,SystemParameters.Parameter_Desc"
+                        Query.SQLQuery = " Select SystemParameters.Parameter_Desc"
+                        Query.SQLQuery += "      ,SystemParameters.Parameter_Code"
                         Query.SQLQuery += " From SystemParameters"
                         Query.SQLQuery += " Where SystemParameters.Parameter_Code In "
                         Query.SQLQuery += " ("
                         Query.SQLQuery += "  Select Parameter_Code"
                         Query.SQLQuery += "  From Monitors"
-                        Query.SQLQuery += "  Where Monitors.County_Code = '" + _SqlText(_strCounty) + "'"
+                        Query.SQLQuery += "  Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + "'"
                         Query.SQLQuery += "    And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "'"
                         Query.SQLQuery += " )"
                         Query.SQLQuery += " Order By SystemParameters.Parameter_Desc"
@@ -239,14 +239,14 @@ Public Class clsParameterCode
                     Else
                         frmMain.Log.LogInfo = "clsParameterCode.RestrictToObjects.TribalMode[True]._strLimitParameter.Length[" + _strLimitParameter.Length.ToString + "]" + _
                                               " _strExcludeParameter.Length[" + _strExcludeParameter.Length.ToString + "]"
-                        Query.SQLQuery = " Select SystemParameters.Parameter_Code"
-                        Query.SQLQuery += "      ,SystemParameters.Parameter_Desc"
+                        Query.SQLQuery = " Select SystemParameters.Parameter_Desc"
+                        Query.SQLQuery += "      ,SystemParameters.Parameter_Code"
                         Query.SQLQuery += " From SystemParameters"
                         Query.SQLQuery += " Where SystemParameters.Parameter_Code In "
                         Query.SQLQuery += " ("
                         Query.SQLQuery += "  Select Parameter_Code"
                         Query.SQLQuery += "  From Monitors"
-                        Query.SQLQuery += "  Where Monitors.County_Code = '" + _SqlText(_strCounty) + "'"
+                        Query.SQLQuery += "  Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + "'"
                         Query.SQLQuery += "    And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "'"
                         Query.SQLQuery += " )"
                         Query.SQLQuery += "And Substr(SystemParameters.Parameter_Code,1," + _nExcludeParameterLength.ToString() + ") <> '" + _strExcludeParameter + "'"
@@ -256,14 +256,14 @@ Public Class clsParameterCode
                     End If
                 Else
                     frmMain.Log.LogInfo = "clsParameterCode.RestrictToObjects.TribalMode[True]._strLimitParameter.Length[" + _strLimitParameter.Length.ToString + "]"
-                    Query.SQLQuery = " Select SystemParameters.Parameter_Code"
-                    Query.SQLQuery += "      ,SystemParameters.Parameter_Desc"
+                    Query.SQLQuery = " Select SystemParameters.Parameter_Desc"
+                    Query.SQLQuery += "      ,SystemParameters.Parameter_Code"
                     Query.SQLQuery += " From SystemParameters"
                     Query.SQLQuery += " Where SystemParameters.Parameter_Code In "
                     Query.SQLQuery += " ("
                     Query.SQLQuery += "  Select Parameter_Code"
                     Query.SQLQuery += "  From Monitors"
-                    Query.SQLQuery += "  Where Monitors.County_Code = '" + _SqlText(_strCounty) + "'"
+                    Query.SQLQuery += "  Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + "'"
                     Query.SQLQuery += "    And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "'"
                     Query.SQLQuery += " )"
                     Query.SQLQuery += " And Substr(SystemParameters.Parameter_Code,1," + _nLimitParameterLength.ToString() + ") = '" + _strLimitParameter + "'"
@@ -286,7 +286,8 @@ Public Class clsParameterCode
                         ' As in Validate, the county field's value is matched against
                         ' Monitors.Tribal_Code here.
                         Query.SQLQuery = "Select Distinct Parameter_Codes.Parameter_Desc, Monitors.Parameter_Code From Monitors, Parameter_Codes Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + _
-                                            "' And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "' And Parameter_Codes.Parameter_Code = Monitors.Parameter_Code Order By Parameter_Codes.Parameter_Desc"
+                                            "' And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "' And Parameter_Codes.Parameter_Code = Monitors.Parameter_Code And" + _
+                                            " Parameter_Codes.Parameter_Code Not In (Select Parameter_Code From SystemParameters) Order By Parameter_Codes.Parameter_Desc"
 
                         frmMain.Log.LogInfo = "clsParameterCode.RestrictToObjects.TribalMode[True]._strCounty [" + _strCounty + "] _strSiteID [" + _strSiteID + "] Query.SQLQuery[" + Query.SQLQuery + "]"
 
@@ -294,6 +295,7 @@ Public Class clsParameterCode
                     Else
                         Query.SQLQuery = "Select Distinct Parameter_Codes.Parameter_Desc, Monitors.Parameter_Code From Monitors, Parameter_Codes Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + _
                                          "' And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "' And Parameter_Codes.Parameter_Code = Monitors.Parameter_Code And" + _
+                                         " Parameter_Codes.Parameter_Code Not In (Select Parameter_Code From SystemParameters) And" + _
                                          " Substr(Parameter_Codes.Parameter_Code,1," + _nExcludeParameterLength.ToString() + ") <> '" + _strExcludeParameter + _
                                          "' Order By Parameter_Codes.Parameter_Desc"
 
@@ -304,6 +306,7 @@ Public Class clsParameterCode
                 Else
                     Query.SQLQuery = "Select Distinct Parameter_Codes.Parameter_Desc, Monitors.Parameter_Code From Monitors, Parameter_Codes Where Monitors.Tribal_Code = '" + _SqlText(_strCounty) + _
                                     "' And  Monitors.Site_ID = '" + _SqlText(_strSiteID) + "' And Parameter_Codes.Parameter_Code = Monitors.Parameter_Code And" + _
+                                    " Parameter_Codes.Parameter_Code Not In (Select Parameter_Code From SystemParameters) And" + _
                                     " Substr(Parameter_Codes.Parameter_Code,1," + _nLimitParameterLength.ToString() + ") = '" + _strLimitParameter + _
                                     "' Order By Parameter_Codes.Parameter_Desc"
 
@@ -504,10 +507,9 @@ Public Class clsParameterCode
 
                     cmb.DropDownStyle = ComboBoxStyle.DropDownList
 
-                    FieldValidationFieldValueInError = ""
-
                     If FieldValidationFieldValueInError.Length > 0 Then
                         SetValue(FieldValidationFieldValueInError)
+                        FieldValidationFieldValueInError = ""
                     End If
                 Else
                     cmb.Enabled = False

@@ -78,6 +78,10 @@ Public Class clsReportedUnit
                                  "Order By Unit_Desc, Unit"
                 Query.Columns = {"Unit_Desc", "Unit"}
                 Query.Execute(cmb, False)
+            Else
+                Query.SQLQuery = pstrSQL
+                Query.Columns = {"Unit_Desc", "Unit"}
+                Query.Execute(cmb)
             End If
         End If
 
@@ -201,7 +205,7 @@ Public Class clsReportedUnit
                         Query.Table = "Units"
                         Query.SQLQuery = "Select Distinct Unit From  Protocols P ,Units U" & _
                                          " Where  U.Unit = P.UN_Unit " & _
-                                         "And UT1_Unit_Type = '" & SqlText(_strUnitType) & "' " & _
+                                         If(_strUnitType.Length > 0, "And UT1_Unit_Type = '" & SqlText(_strUnitType) & "' ", "") & _
                                          "And SM_Pa_Parameter_Code = '" & SqlText(strParameterCode) & "' " & _
                                          "And P.UN_Unit = '" & SqlText(strUnit) & "'"
                         Query.Columns = {"Unit"}
@@ -226,7 +230,7 @@ Public Class clsReportedUnit
                     ErrorMessage = "*** Programming error Transaction cannot be validated-> [clsReportedUnit] Invaid number of arguments passed to Validate function, expected 1 received " & poValidationArgs.ValidationArgElements.Count.ToString & " please contact the Help Desk at: callcenter@helpdesk.example"
                 End If
             Catch oExecp As Exception
-
+                ErrorMessage = "*** The following unexpected error occurred [" & oExecp.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
             End Try
         End If
 
@@ -344,12 +348,14 @@ Public Class clsReportedUnit
                     Query.SQLQuery = " Select Distinct Unit_Desc"
                     Query.SQLQuery += "      ,Unit "
                     Query.SQLQuery += " From Units "
+                    Query.SQLQuery += " Where Unit Not In (Select Unit From SystemUnits)"
                     Query.SQLQuery += " Order By Unit_Desc, Unit"
                 Else
                     Query.SQLQuery = " Select Distinct Unit_Desc"
                     Query.SQLQuery += "      ,Unit "
                     Query.SQLQuery += " From Units "
                     Query.SQLQuery += " Where UT1_Unit_Type = '" & SqlText(_strUnitType) & "'"
+                    Query.SQLQuery += "   And Unit Not In (Select Unit From SystemUnits)"
                     Query.SQLQuery += " Order By Unit_Desc, Unit"
                 End If
             End If

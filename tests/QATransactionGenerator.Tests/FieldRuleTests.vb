@@ -1,5 +1,6 @@
 ''' <summary>
-''' The rules of the action indicator and the assessment concentration fields.
+''' The rules of the action indicator and the assessment concentration fields, and the lists of
+''' the parameter code and reported unit fields.
 ''' </summary>
 Public Class FieldRuleTests
     <Fact>
@@ -35,5 +36,54 @@ Public Class FieldRuleTests
         Assert.Equal(frmTransactionBase.ValidationStates.enError, enState)
         Assert.Contains("Action Indicator [X] is not valid", strMessage)
         Assert.Contains("Assessment Concentration [4x] is not a number", strMessage)
+    End Sub
+
+    Private Function _listed(ByVal poForm As Form, ByVal penField As clsFieldComponent.FieldDefinitions) As String()
+        Dim oList As ucDropDownWithSearch = CType(Fields(CType(poForm, frmTransactionBase)).First(Function(c) c.FieldDefinition = penField).Field, ucDropDownWithSearch)
+        Return oList.Items.Cast(Of clsListValueText)().Select(Function(i) i.Value2).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TheParameterCodeListFollowsTheSiteInBothModes()
+        Dim oMain As frmMain = StartProgramWithReferenceData("Insert Into SystemParameters (Parameter_Code, Parameter_Desc) Values ('88101', 'PM2.5 LC (sample)')")
+        Dim strPicked As String = ""
+        Dim astrTribal() As String = Nothing
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnDuplicate"),
+             Sub(f)
+                 Fill(CType(f, frmTransactionBase), "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0002", "ParameterCode=42101", "SiteNumber=0001")
+                 strPicked = Fields(CType(f, frmTransactionBase)).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.ParameterCode).Value()
+                 ClickButton(f, "Cancel")
+             End Sub)
+        OnUi(Sub() oMain.mnuTribalMode.PerformClick())
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnDuplicate"),
+             Sub(f)
+                 Fill(CType(f, frmTransactionBase), "CountyCodeTribalCode=901", "SiteNumber=0003")
+                 astrTribal = _listed(f, clsFieldComponent.FieldDefinitions.ParameterCode)
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal("42101", strPicked)
+        Assert.Equal({"88101", "44201"}, astrTribal)
+    End Sub
+
+    <Fact>
+    Public Sub TheReportedUnitListHoldsTheFormsOwnUnitsEachOnce()
+        Dim oMain As frmMain = StartProgramWithReferenceData("Insert Into SystemUnits (Unit, Unit_Desc, UT1_Unit_Type) Values ('061', 'Liters per minute (LC)', 'FLOW')")
+        Dim astrOzone() As String = Nothing
+        Dim astrFlow() As String = Nothing
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnOzoneSRP"),
+             Sub(f)
+                 astrOzone = _listed(f, clsFieldComponent.FieldDefinitions.ReportedUnit)
+                 ClickButton(f, "Cancel")
+             End Sub)
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnSemiAnnualFlowRateAudit"),
+             Sub(f)
+                 Fill(CType(f, frmTransactionBase), "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "ParameterCode=88101")
+                 astrFlow = _listed(f, clsFieldComponent.FieldDefinitions.ReportedUnit)
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal({"008", "007"}, astrOzone)
+        Assert.Equal({"061", "062"}, astrFlow)
     End Sub
 End Class
