@@ -490,8 +490,9 @@ Public Class frmAnnualPerformanceEvaluation
     ''' Runs the base field validation first. Then, for inserts only, it checks the ten
     ''' concentration levels pair by pair and requires at least one level with both values present.
     ''' Returns the worst of three results: the base status, the per-pair validation status and the
-    ''' missing-pair error. Exceptions while reading the levels are swallowed. Levels checked before
-    ''' the failure still count, and with none found the insert is still rejected below.
+    ''' missing-pair error. An exception while reading the levels makes the result an error with the
+    ''' exception's message. Levels checked before the failure still count, and with none found the
+    ''' insert is still rejected below.
     ''' </summary>
     Public Overrides Function ValidateTransaction(ByRef pstrMessage As String, ByVal poTransaction As clsATransaction, Optional ByVal pbValidateAll As Boolean = False) As ValidationStates
         Dim enStatusCurrent As ValidationStates = ValidationStates.enValid
@@ -614,7 +615,8 @@ Public Class frmAnnualPerformanceEvaluation
                 If enStatusBase > enStatus Then enStatus = enStatusBase
             End If
         Catch ex As Exception
-            'Do Nothing
+            enStatus = ValidationStates.enError
+            pstrMessage = pstrMessage + vbCrLf + "*** The following unexpected error occurred [" + ex.Message + "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
 
         '+++ Check results if all pairs were bad +++
@@ -718,7 +720,8 @@ Public Class frmAnnualPerformanceEvaluation
     ''' below decides. A pair that fails validation therefore still counts toward the one-pair rule
     ''' on inserts. A half-filled or empty pair returns False and leaves both controls' statuses as
     ''' they were. penStatus only rises: it is raised to the assessment control's result when that
-    ''' result is worse than the value passed in. pstrMessage grows only in that case.
+    ''' result is worse than the value passed in. pstrMessage grows whenever that result is a warning
+    ''' or an error.
     ''' </summary>
     Private Function _validateConcentrations(ByRef penStatus As ValidationStates, ByRef pstrMessage As String, ByRef poMonitorControl As clsBaseLevelMonitorConcentration, ByRef poAssessmentControl As clsBaseLevelAssessmentConcentration, _
                                              ByVal pstrMontiorConcentration As String, ByVal pstrAssessmentConcentration As String, ByVal plMonitorFieldDefinition As clsFieldComponent.FieldDefinitions, ByVal plAssessmentFieldDefinition As clsFieldComponent.FieldDefinitions) As Boolean
@@ -731,8 +734,9 @@ Public Class frmAnnualPerformanceEvaluation
 
         'Get values needed for validation
         Try
-            ' If this read fails, both strings stay empty and the pair is validated with an empty
-            ' parameter code and date.
+            ' If this read fails, the strings stay empty and the pair is validated with an empty
+            ' action indicator, parameter code and date.
+            strActionIndicator = Me.Transaction.TransactionElements(TransactionElements.ActionIndicator).Value
             strParameterCode = Me.Transaction.TransactionElements(TransactionElements.ParameterCode).Value
             strAssessmentDate = Me.Transaction.TransactionElements(TransactionElements.AssessmentDate).Value
         Catch ex2 As Exception
@@ -753,9 +757,9 @@ Public Class frmAnnualPerformanceEvaluation
                 oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
                 ' These arguments match the fields registered with addValidationControlArg for
                 ' each assessment concentration: the action indicator, the parameter code, the
-                ' assessment date and the matching monitor concentration. Parameter code and date
-                ' come from the transaction read above. If that read failed, they go in as empty
-                ' strings.
+                ' assessment date and the matching monitor concentration. Action indicator,
+                ' parameter code and date come from the transaction read above. If that read
+                ' failed, they go in as empty strings.
                 oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
                 '************************ Site Change ************************ 
                 ' Pass Assessment date to validate against
@@ -767,20 +771,21 @@ Public Class frmAnnualPerformanceEvaluation
                 ' Only the assessment control is validated here. The monitor value reaches
                 ' validation only as an argument to its paired assessment control.
                 enStatus = poAssessmentControl.Validate(oValidationArgs)
-                ' The comparison relies on ValidationStates being ordered by severity. The caller
-                ' passes the same status variable for all ten levels, so it holds the worst status
-                ' seen so far in this run.
-                If enStatus > penStatus Then
+                ' The comparisons rely on ValidationStates being ordered by severity. Every pair that
+                ' is not valid is marked and reported, even when an earlier level already gave the
+                ' same state. The caller passes the same status variable for all ten levels, so it
+                ' holds the worst status seen so far in this run.
+                If enStatus > ValidationStates.enValid Then
                     If enStatus = ValidationStates.enWarning Then
-                        ' A result worse than the current worst that is not a warning is reported
-                        ' as an error, and its error message is used.
+                        ' A result that is not valid and not a warning is reported as an error,
+                        ' and its error message is used.
                         poAssessmentControl.FieldValidationStatus = ValidationStates.enWarning
                         pstrMessage = CStr(pstrMessage + vbCrLf + vbCrLf + poAssessmentControl.WarningMessage)
                     Else
                         poAssessmentControl.FieldValidationStatus = ValidationStates.enError
                         pstrMessage = CStr(pstrMessage + vbCrLf + vbCrLf + poAssessmentControl.ErrorMessage)
                     End If
-                    penStatus = enStatus
+                    If enStatus > penStatus Then penStatus = enStatus
                 End If
             End If
         End If

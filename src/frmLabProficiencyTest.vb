@@ -113,7 +113,7 @@ Public Class frmLabProficiencyTest
         ' The base result is the starting state. The checks below only ever lower it to enError
         ' and never restore enValid.
         lnValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
-        ' Any exception ends the checks, and the state reached so far is returned without a
+        ' Any exception ends the checks and makes the transaction an error with the exception's
         ' message.
         Try
 
@@ -141,20 +141,8 @@ Public Class frmLabProficiencyTest
                     lnValidationState = ValidationStates.enError
                     _oParameterCode.FieldValidationStatus = ValidationStates.enError
                     _oParameterCode.FieldValidationFieldValueInError = lstrParameterCode
-                    pstrMessage += "Parameter Code [" & lstrParameterCode & "] is not valid"
+                    pstrMessage += vbNewLine & "Parameter Code [" & lstrParameterCode & "] is not valid"
                 End If
-            End If
-
-            loQuery.Table = "Parameter_Codes"
-            loQuery.SQLQuery = "Select Parameter_Codes.Parameter_Code From Parameter_Codes Where Parameter_Codes.Parameter_Code = '" & Replace(lstrParameterCode, "'", "''") & "'"
-            loQuery.Columns = New String() {"Parameter_Code"}
-            loDataTable = loQuery.Execute
-
-            If loDataTable Is Nothing Then
-                lnValidationState = ValidationStates.enError
-                pstrMessage += vbNewLine & "Parameter Code [" & lstrParameterCode & "] is invalid"
-                _oParameterCode.FieldValidationStatus = ValidationStates.enError
-                _oParameterCode.FieldValidationFieldValueInError = lstrParameterCode
             End If
 
             ' The unit lookup runs only for action indicators "I" and "U". Other indicators accept
@@ -192,7 +180,8 @@ Public Class frmLabProficiencyTest
                 End If
             End If
         Catch ex As Exception
-
+            lnValidationState = ValidationStates.enError
+            pstrMessage = pstrMessage + vbNewLine + "*** The following unexpected error occurred [" + ex.Message + "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
 
         Return lnValidationState

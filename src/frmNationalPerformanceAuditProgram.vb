@@ -536,6 +536,9 @@ Public Class frmNationalPerformanceAuditProgram
                 'Validate the Assessment Level 1 Measurement with the Assessment Value 
                 If Transaction.TransactionElements(TransactionElements.Level1MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level1AssessmentConcentration).Value.Length > 0 Then
                     _bValidPair = True
+                    ' Clear an earlier run's flag first, so that only this validation marks the pair.
+                    _oLevel1MonitorConcentration.FieldValidationStatus = ValidationStates.enValid
+                    _oLevel1AssessmentConcentration.FieldValidationStatus = ValidationStates.enValid
                     ' strCheckReference carries the monitor value and strReference the assessment
                     ' value. Each level that has a pair overwrites both.
                     strCheckReference = Transaction.TransactionElements(TransactionElements.Level1MonitorConcentration).Value
@@ -556,12 +559,11 @@ Public Class frmNationalPerformanceAuditProgram
                         ' Validate call in this method.
                         enTempValidationStatus = _oLevel1AssessmentConcentration.Validate(oValidationArgs)
 
-                        ' This comparison relies on the numeric order of ValidationStates, so the
-                        ' overall status only ever moves towards worse. A message is appended only
-                        ' when this pair raises the status. A later pair of the same severity adds
-                        ' no text. For example, if level 1 returns a warning and level 2 also
-                        ' returns a warning, only the level-1 warning reaches pstrMessage.
-                        If enTempValidationStatus > enValidationStatus Then
+                        ' These comparisons rely on the numeric order of ValidationStates, so the
+                        ' overall status only ever moves towards worse. Every pair that is not
+                        ' valid appends its message, even when an earlier level or the base
+                        ' validation already gave the same state.
+                        If enTempValidationStatus > ValidationStates.enValid Then
                             If enTempValidationStatus = ValidationStates.enWarning Then
                                 ' The blank line separates this message from whatever base
                                 ' validation or an earlier pair already wrote.
@@ -570,15 +572,11 @@ Public Class frmNationalPerformanceAuditProgram
                                 pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel1AssessmentConcentration.ErrorMessage
                             End If
 
-                            enValidationStatus = enTempValidationStatus
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
 
                         End If
 
                     End If
-
-                    'Turn off the warning
-                    _oLevel1MonitorConcentration.FieldValidationStatus = ValidationStates.enValid
-                    _oLevel1AssessmentConcentration.FieldValidationStatus = ValidationStates.enValid
                 End If
 
                 'Validate the Assessment Level 2 Measurement with the Assessment Value 
@@ -597,14 +595,14 @@ Public Class frmNationalPerformanceAuditProgram
 
                         enTempValidationStatus = _oLevel2AssessmentConcentration.Validate(oValidationArgs)
 
-                        If enTempValidationStatus > enValidationStatus Then
+                        If enTempValidationStatus > ValidationStates.enValid Then
                             If enTempValidationStatus = ValidationStates.enWarning Then
                                 pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel2AssessmentConcentration.WarningMessage
                             Else
                                 pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel2AssessmentConcentration.ErrorMessage
                             End If
 
-                            enValidationStatus = enTempValidationStatus
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
 
                         End If
 
@@ -612,268 +610,253 @@ Public Class frmNationalPerformanceAuditProgram
                 End If
 
                 'Validate the Assessment Level 3 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level3MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level3AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level3MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level3AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level3MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level3AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level3MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level3AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level3MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level3AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level3MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level3AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel3AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel3AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel3AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel3AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel3AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel3AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 4 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level4MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level4AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level4MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level4AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level4MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level4AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level4MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level4AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level4MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level4AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level4MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level4AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel4AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel4AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel4AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel4AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel4AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel4AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 5 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level5MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level5AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level5MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level5AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level5MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level5AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level5MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level5AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level5MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level5AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level5MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level5AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel5AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel5AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel5AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel5AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel5AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel5AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 6 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level6MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level6AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level6MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level6AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level6MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level6AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level6MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level6AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level6MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level6AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level6MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level6AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel6AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel6AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel6AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel6AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel6AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel6AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
 
                 'Validate the Assessment Level 7 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level7MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level7AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level7MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level7AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level7MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level7AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level7MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level7AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level7MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level7AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level7MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level7AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel7AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel7AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel7AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel7AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel7AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel7AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 8 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level8MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level8AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level8MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level8AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level8MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level8AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level8MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level8AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level8MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level8AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level8MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level8AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel8AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel8AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel8AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel8AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel8AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel8AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 9 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level9MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level9AssessmentConcentration).Value.Length > 0 Then
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level9MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level9AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level9MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level9AssessmentConcentration).Value.Length > 0 Then
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level9MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level9AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level9MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level9AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level9MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level9AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel9AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel9AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel9AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel9AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel9AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel9AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
                 'Validate the Assessment Level 10 Measurement with the Assessment Value 
-                If Not _bValidPair Then
-                    If Transaction.TransactionElements(TransactionElements.Level10MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level10AssessmentConcentration).Value.Length > 0 Then
-                        ' This is the last level; if no pair has been found by the end of it, the
-                        ' required-pair check after the Try fails.
-                        _bValidPair = True
-                        strCheckReference = Transaction.TransactionElements(TransactionElements.Level10MonitorConcentration).Value
-                        strReference = Transaction.TransactionElements(TransactionElements.Level10AssessmentConcentration).Value
-                        If strReference.Length > 0 Then
+                If Transaction.TransactionElements(TransactionElements.Level10MonitorConcentration).Value.Length > 0 And Transaction.TransactionElements(TransactionElements.Level10AssessmentConcentration).Value.Length > 0 Then
+                    ' This is the last level; if no pair has been found by the end of it, the
+                    ' required-pair check after the Try fails.
+                    _bValidPair = True
+                    strCheckReference = Transaction.TransactionElements(TransactionElements.Level10MonitorConcentration).Value
+                    strReference = Transaction.TransactionElements(TransactionElements.Level10AssessmentConcentration).Value
+                    If strReference.Length > 0 Then
 
-                            oValidationArgs.Clear()
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level10MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
-                            oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level10AssessmentConcentration, strReference, True)
+                        oValidationArgs.Clear()
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ActionIndicator, strActionIndicator, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.ParameterCode, strParameterCode, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strDate, True)
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level10MonitorConcentration, strCheckReference, True)              'Needed for Indicated Value Validation within Actual value validation 
+                        oValidationArgs.Add(clsFieldComponent.FieldDefinitions.Level10AssessmentConcentration, strReference, True)
 
-                            enTempValidationStatus = _oLevel10AssessmentConcentration.Validate(oValidationArgs)
+                        enTempValidationStatus = _oLevel10AssessmentConcentration.Validate(oValidationArgs)
 
-                            If enTempValidationStatus > enValidationStatus Then
-                                If enTempValidationStatus = ValidationStates.enWarning Then
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel10AssessmentConcentration.WarningMessage
-                                Else
-                                    pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel10AssessmentConcentration.ErrorMessage
-                                End If
-
-                                enValidationStatus = enTempValidationStatus
-
+                        If enTempValidationStatus > ValidationStates.enValid Then
+                            If enTempValidationStatus = ValidationStates.enWarning Then
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel10AssessmentConcentration.WarningMessage
+                            Else
+                                pstrMessage += (ControlChars.NewLine & ControlChars.NewLine) + _oLevel10AssessmentConcentration.ErrorMessage
                             End If
 
+                            If enTempValidationStatus > enValidationStatus Then enValidationStatus = enTempValidationStatus
+
                         End If
+
                     End If
                 End If
 
 
             End If
         Catch ex As Exception
-
+            enValidationStatus = ValidationStates.enError
+            pstrMessage += ControlChars.NewLine & "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
 
         ' This runs after the Try, so the at-least-one-pair rule applies even when the checks

@@ -384,9 +384,9 @@ Partial Public Class frmOzoneSRP
                     _oReportedUnit.FieldValidationStatus = ValidationStates.enError
                     _oReportedUnit.FieldValidationFieldValueInError = strReportedUnit
                     _oReportedUnit.ErrorMessage = "Reported Unit is invalid for Parameter [" & strParameterCode & "]"
-                    ' Appended with no leading line break, so this text runs straight on from
-                    ' whatever the base validation already wrote.
-                    pstrMessage += _oReportedUnit.ErrorMessage
+                    ' Starts with a line break, like the pair messages below, so it does not run on
+                    ' from whatever the base validation already wrote.
+                    pstrMessage += vbCrLf & _oReportedUnit.ErrorMessage
                     enValidationStatus = enReportUnitValidationStatus
                 End If
             End If
@@ -621,11 +621,12 @@ Partial Public Class frmOzoneSRP
             End If
 
         Catch ex As Exception
-
+            enValidationStatus = ValidationStates.enError
+            pstrMessage += vbCrLf & "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
 
-        ' If any check inside the Try throws, the remaining checks are skipped. The status and
-        ' message built up to that point are returned.
+        ' If any check inside the Try throws, the remaining checks are skipped and the transaction
+        ' is an error whose message names the exception.
         Return enValidationStatus
     End Function
 

@@ -274,8 +274,9 @@ Public Class frmSpeciationFlowRateVerification
                 oReturnState = oValidationState
             End If
 
-        Catch
-
+        Catch ex As Exception
+            oReturnState = ValidationStates.enError
+            pstrMessage += vbNewLine & "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
 
         Return oReturnState

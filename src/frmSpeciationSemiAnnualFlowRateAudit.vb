@@ -211,7 +211,9 @@ Partial Public Class frmSpeciationSemiAnnualFlowRateAudit
             enCurrValidationState = _oAssessmentFlowRate.Validate(ovArgs)
             If enCurrValidationState > enValidationState Then enValidationState = enCurrValidationState
 
-        Catch
+        Catch ex As Exception
+            enValidationState = ValidationStates.enError
+            pstrMessage += vbNewLine & "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
         End Try
         Return enValidationState
     End Function

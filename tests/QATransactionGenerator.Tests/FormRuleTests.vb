@@ -2,6 +2,7 @@
 ''' The entry forms' own rules, run on what the user entered in the form.
 ''' </summary>
 Public Class FormRuleTests
+    Private ReadOnly _astrSite() As String = {"ActionIndicator=I", "PerformingAgency=0901", "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "AssessmentDate=20261201", "POC=1", "ReportedUnit=007"}
     Private ReadOnly _astrOzoneSRP() As String = {"VerificationType=STANDARD", "PerformingAgency=0901", "PQAO=0901", "ParameterCode=44201", "AuthoritativeStandardID=SRP11", "AuthoritativeStandardLevel=1", "TransferStandardID=TS-0042", "TransferStandardLevel=1", "AssessmentDate=20261201", "ReportedUnit=007"}
 
     <Fact>
@@ -33,6 +34,38 @@ Public Class FormRuleTests
         Assert.Equal(frmTransactionBase.ValidationStates.enError, OnUi(Function() oInsert.Status))
         Assert.Contains("You must enter at least 1 (One) Transfer Standard", CType(oInsert.TransactionForm, frmTransactionBase).ErrorMessage)
         Assert.Equal(frmTransactionBase.ValidationStates.enValid, OnUi(Function() oUpdate.Status))
+    End Sub
+
+    <Fact>
+    Public Sub OzoneSRPStartsItsUnitMessageOnANewLine()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oRow As ucTransaction = AddEntry(oMain, "btnOzoneSRP", _astrOzoneSRP.Where(Function(v) Not v.StartsWith("ReportedUnit")).Concat({"ActionIndicator=I", "TransferStandardvalue1=0.05", "AuthoritativeStandardValue1=0.049"}).ToArray())
+        Assert.Contains(vbCrLf & "Reported Unit is invalid for Parameter [44201]", CType(oRow.TransactionForm, frmTransactionBase).ErrorMessage)
+    End Sub
+
+    <Fact>
+    Public Sub EveryCompleteLevelPairIsCheckedAndEachWarningShown()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oNPAP As ucTransaction = AddEntry(oMain, "btnNationalPerformanceAuditProgram", _astrSite.Concat({"ParameterCode=42101", "NPAPType=TTP", "MonitorMethodCode=054", "AssessmentMethodCode=054", "Level1MonitorConcentration=0.04", "Level1AssessmentConcentration=0.1", "Level3MonitorConcentration=2", "Level3AssessmentConcentration=9"}).ToArray())
+        Dim oAnnualPE As ucTransaction = AddEntry(oMain, "btnAnnualPerformanceEvaluation", _astrSite.Concat({"ParameterCode=44201", "MonitorMethodCode=087", "Level1MonitorConcentration=0.012", "Level1AssessmentConcentration=0.03", "Level2MonitorConcentration=0.03", "Level2AssessmentConcentration=0.09"}).ToArray())
+        Dim fnWarned As Func(Of ucTransaction, String) = Function(r) OnUi(Function() String.Join(" ", Fields(r.TransactionForm).Where(Function(f) f.FieldValidationStatus = frmTransactionBase.ValidationStates.enWarning).Select(Function(f) f.FieldDefinition.ToString())))
+        Assert.Equal("Level1AssessmentConcentration Level3AssessmentConcentration", fnWarned(oNPAP))
+        Assert.Contains("Audit Level 3", CType(oNPAP.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.Contains("Audit Level 2", CType(oAnnualPE.TransactionForm, frmTransactionBase).ErrorMessage)
+    End Sub
+
+    <Fact>
+    Public Sub LabPTReportsAMissingOrUnknownParameterCodeOnceOnItsOwnLine()
+        Dim oMain As frmMain = StartProgramWithReferenceData("Insert Into SystemParameters Values ('99999', 'Local parameter')")
+        Dim astrLabPT() As String = {"ActionIndicator=I", "PerformingAgency=0901", "AssessmentDate=20261201", "ReportedUnit=077", "LaboratoryResponseValue1=0.25", "AssessmentMass1=0.24"}
+
+        Dim oMissing As ucTransaction = AddEntry(oMain, "btnLabProficiencyTest", astrLabPT.Concat({"PQAO=0901"}).ToArray())
+        Dim oUnknown As ucTransaction = AddEntry(oMain, "btnLabProficiencyTest", astrLabPT.Concat({"ParameterCode=99999"}).ToArray())
+        Assert.DoesNotContain("Parameter Code []", CType(oMissing.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.Contains(vbNewLine & "Parameter Code [99999] is not valid", CType(oUnknown.TransactionForm, frmTransactionBase).ErrorMessage)
+        Assert.DoesNotContain("[99999] is invalid", CType(oUnknown.TransactionForm, frmTransactionBase).ErrorMessage)
     End Sub
 
     <Fact>
