@@ -177,9 +177,7 @@ Public Class clsAssessmentMethodCode
           Else
             If (lstrMonitorMethodCode.Length > 0 And lstrParameterCode.Length > 0) Then
               Query.Table = "Sampling_Methodologies"
-              ' This filter uses the code stored by RestrictToObjects, not the parameter passed
-              ' in.
-              If _strParameterCode = "42101" Then
+              If lstrParameterCode = "42101" Then
                  Query.SQLQuery = "Select Methodology_Code From Sampling_Methodologies Where PA_Parameter_Code = '" & Replace(lstrParameterCode, "'", "''") & "' And Methodology_Code = '" & Replace(lstrMonitorMethodCode, "'", "''") & "'  " & _
                                   "And Substr(Reference_Method_ID,1,1) = 'R'"
               Else
@@ -208,7 +206,7 @@ Public Class clsAssessmentMethodCode
         End If
 
       Catch ex As Exception
-
+        Me.ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
       End Try
     End If
     Return vnsResult

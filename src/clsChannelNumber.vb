@@ -49,7 +49,7 @@ Public Class clsChannelNumber
 
     ''' <summary>
     ''' This is called as related fields change, and it caches each identifying value. The list is
-    ''' rebuilt only once all four cached values are non-empty.
+    ''' rebuilt only once all four cached values are non-empty, and emptied until then.
     ''' </summary>
     Public Overloads Overrides Sub RestrictToObjects(ByRef poField As clsFieldComponent)
         Dim dt As DataTable
@@ -61,7 +61,7 @@ Public Class clsChannelNumber
         If poField.FieldDefinition = clsFieldComponent.FieldDefinitions.StateCodeTribalIndicator Then
             _strState = poField.ToString
             ' A new state clears the cached county, so a county chosen under the previous state is
-            ' never paired with the new one. The list is not rebuilt until a county arrives again.
+            ' never paired with the new one. The list stays empty until a county arrives again.
             _strCounty = ""
         End If
 
@@ -121,6 +121,10 @@ Public Class clsChannelNumber
                     vbTab & "A) Define the Site Sampler in AQS and update the reference tables" & vbCrLf & vbCrLf &
                     vbTab & "B) If the Site Sampler already exists in AQS update the reference tables"
             End If
+        Else
+            ' Until all four are known again, no channel of an earlier sampler stays selectable.
+            _cmb.Items.Clear()
+            _cmb.Enabled = False
         End If
 
     End Sub
@@ -222,10 +226,10 @@ Public Class clsChannelNumber
                                     nChannelNumber = -1
                                 End Try
 
-                                ' Accepts channels from 0 through Channel_Count. With a count of
-                                ' 4, "0" to "4" pass, while "5" or a non-number fail. A non-number
-                                ' fails because it parses to -1.
-                                If nChannelNumber > -1 And nChannelNumber <= nMaxChannelNumber Then
+                                ' Accepts channels from 1 through Channel_Count. With a count of
+                                ' 4, "1" to "4" pass, while "0", "5" or a non-number fail. A
+                                ' non-number fails because it parses to -1.
+                                If nChannelNumber > 0 And nChannelNumber <= nMaxChannelNumber Then
                                     FieldValidationFieldValueInError = ""
                                     FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
                                     nValidationState = frmTransactionBase.ValidationStates.enValid
@@ -245,7 +249,7 @@ Public Class clsChannelNumber
                     End If
 
                 Catch ex As Exception
-
+                    ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
                 End Try
 
             Else

@@ -30,7 +30,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
             _lbl.Text = "Tribal Code"
             _cmb.Items.Clear()
             Query.Table = "SystemTribal_Areas"
-            Query.SQLQuery = "Select Tribal_Desc, Tribal_Code  From SystemTribal_Areas Where Tribal_Code Order By Tribal_Code, Tribal_Desc"
+            Query.SQLQuery = "Select Tribal_Desc, Tribal_Code  From SystemTribal_Areas Where Tribal_Code <> '' Order By Tribal_Code, Tribal_Desc"
             Query.Columns = {"Tribal_Desc", "Tribal_Code"}
             Query.Execute(_cmb)
 
@@ -133,7 +133,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                 End If
             End If
         Else
-            ' An exception leaves the result at enError without setting a message.
+            ' An exception leaves the result at enError with its message.
             Try
                 Dim lstrState As String = "",
                     lstrCounty As String = ""
@@ -189,6 +189,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                     End If
                 End If
             Catch ex As Exception
+                Me.ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
             End Try
         End If
         Return lstrReturn

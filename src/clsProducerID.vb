@@ -94,7 +94,7 @@ Public Class clsProducerID
                 Dim strProducerID As String = ""
                 Dim dt As DataTable = Nothing
 
-                ' Any exception below is swallowed and leaves v at enError with no message.
+                ' Any exception below leaves v at enError with its message.
                 Try
                     strProducerID = poValidationArgs.ValidationArgElements.Item(0).ToString()
                     If strProducerID.Length > 0 Then
@@ -121,7 +121,8 @@ Public Class clsProducerID
                         FieldValidationStatus = frmTransactionBase.ValidationStates.enError
                     End If
                 Catch ex As Exception
-
+                    FieldValidationStatus = frmTransactionBase.ValidationStates.enError
+                    ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
                 End Try
             Else
                 ErrorMessage = "*** Programming error Transaction cannot be validated" &

@@ -60,6 +60,9 @@ Public Class clsSiteNumber
 
         If poField.FieldDefinition = FieldDefinitions.StateCodeTribalIndicator Then
             _strState = poField.ToString
+            ' A new state reloads the county list with nothing chosen, so the county is chosen
+            ' again before sites are loaded.
+            _strCounty = ""
         End If
         If poField.FieldDefinition = FieldDefinitions.CountyCodeTribalCode Then
             _strCounty = poField.ToString
@@ -119,6 +122,10 @@ Public Class clsSiteNumber
                     _cmb.Enabled = False
                     ErrorMessage = "No sites exist for" & " State [" & _strState & "] County [" & _strCounty & "]"
                 End If
+            Else
+                ' Without a state and a county no site of an earlier choice stays selectable.
+                _cmb.Items.Clear()
+                _cmb.Enabled = False
             End If
         End If
     End Sub

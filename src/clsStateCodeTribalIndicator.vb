@@ -147,6 +147,7 @@ Public Class clsStateCodeTribalIndicator
                     ErrorMessage = "*** Programming error Transaction cannot be validated-> [clsStateCodeTribalIndicator] Invaid number of arguments passed to Validate function, expected 1 received " & poValidationArgs.ValidationArgElements.Count.ToString & " please contact IXDEZO Help Desk at: helpdesk@support.example"
                 End If
             Catch ex As Exception
+                ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
             End Try
         End If
 

@@ -46,6 +46,8 @@ Public Class clsTransactionType
                     ' form shows no error.
                     If Me.FieldState = FieldStates.Rendering Then
                         Me.RequiredMessage = Me.RequiredMessage
+                    Else
+                        Me.ErrorMessage = Me.RequiredMessage
                     End If
 
                 Else

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The rules of the action indicator and the assessment concentration fields.
+''' The rules of the action indicator, the assessment concentration and the site fields.
 ''' </summary>
 Public Class FieldRuleTests
     <Fact>
@@ -35,5 +35,49 @@ Public Class FieldRuleTests
         Assert.Equal(frmTransactionBase.ValidationStates.enError, enState)
         Assert.Contains("Action Indicator [X] is not valid", strMessage)
         Assert.Contains("Assessment Concentration [4x] is not a number", strMessage)
+    End Sub
+
+    <Fact>
+    Public Sub AnotherStateEmptiesTheSiteAndChannelListsUntilACountyIsChosen()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+        Dim anItems() As Integer = Nothing
+
+        OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnSpeciationFlowRateVerification"),
+             Sub(f)
+                 Fill(CType(f, frmTransactionBase), "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "SamplerID=SMP01", "StateCodeTribalIndicator=07")
+                 anItems = Fields(CType(f, frmTransactionBase)).Where(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.SiteNumber OrElse c.FieldDefinition = clsFieldComponent.FieldDefinitions.ChannelNumber).Select(Function(c) CType(c.Field, ucDropDownWithSearch).Items.Count).ToArray()
+                 ClickButton(f, "Cancel")
+             End Sub)
+        Assert.Equal({0, 0}, anItems)
+    End Sub
+
+    <Fact>
+    Public Sub TribalModeOffersEverySystemTribalCode()
+        Dim oMain As frmMain = StartProgramWithReferenceData("Insert Into Tribal_Areas Values ('A12', 'Tribal Area Three (sample)'); Insert Into SystemTribal_Areas Values ('Tribal Area Three (sample)', 'A12');")
+
+        OnUi(Sub() oMain.mnuTribalMode.PerformClick())
+        Assert.Equal("A12", OnUi(Function()
+                                     Dim oForm As New frm1PointQC
+                                     Fill(oForm, "CountyCodeTribalCode=A12")
+                                     Return Fields(oForm).First(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.CountyCodeTribalCode).Value()
+                                 End Function))
+    End Sub
+
+    <Fact>
+    Public Sub ALoadedRowIsCheckedAgainstItsOwnParameterAndSiteSampler()
+        Dim oMain As frmMain = StartProgramWithReferenceData(
+            "Insert Into SavedTransactions Values ('S1', 'Audits', 'Y');
+             Insert Into Transactions Values ('S1', 'T1', 'NPAP'), ('S1', 'T2', 'Speciation Flow Rate V');
+             Insert Into TransactionElements Values ('T1', 'E1', 'ParameterCode', '42101'), ('T1', 'E2', 'AssessmentMethodCode', '593'),
+                 ('T2', 'E3', 'StateCodeTribalIndicator', '03'), ('T2', 'E4', 'CountyCodeTribalCode', '001'), ('T2', 'E5', 'SiteNumber', '0001'),
+                 ('T2', 'E6', 'SamplerID', 'SMP01'), ('T2', 'E7', 'ChannelNumber', '0');")
+        Dim lstTexts As New List(Of String)
+
+        OnUi(Sub() oMain.LoadTransactions("S1"))
+        For Each oRow As ucTransaction In Rows(oMain)
+            OnUi(Sub() oRow.btnTransactionState.PerformClick(), Answer(lstTexts))
+        Next
+        Assert.Contains("Assessment Method Code [593] is not valid for Parameter [42101]", lstTexts(0))
+        Assert.Contains("Channel Number is invalid for", lstTexts(1))
     End Sub
 End Class
