@@ -84,6 +84,11 @@ Public Class clsSamplerID
                 _cmb.Enabled = False
                 ErrorMessage = "No Site Samplers exist for  State [" & _strState & "] County [" & _strCounty & "] Site ID [" & _strSiteID & "]." & vbCrLf & vbCrLf & "Possible Solutions:" & vbCrLf & vbTab & "A) Define the Site Sampler in AQS and update the reference tables" & vbCrLf & vbCrLf & vbTab & "B) If the Site Sampler already exists in AQS update the reference tables"
             End If
+        Else
+            ' Until state, county and site are known again, no sampler of an earlier site stays
+            ' selectable.
+            _cmb.Items.Clear()
+            _cmb.Enabled = False
         End If
     End Sub
     ''' <summary>

@@ -107,17 +107,17 @@ Public Class FieldRuleTests
     End Sub
 
     <Fact>
-    Public Sub AnotherStateEmptiesTheSiteAndChannelListsUntilACountyIsChosen()
+    Public Sub AnotherStateEmptiesTheSiteSamplerAndChannelListsUntilACountyIsChosen()
         Dim oMain As frmMain = StartProgramWithReferenceData()
         Dim anItems() As Integer = Nothing
 
         OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btnSpeciationFlowRateVerification"),
              Sub(f)
                  Fill(CType(f, frmTransactionBase), "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "SamplerID=SMP01", "StateCodeTribalIndicator=07")
-                 anItems = Fields(CType(f, frmTransactionBase)).Where(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.SiteNumber OrElse c.FieldDefinition = clsFieldComponent.FieldDefinitions.ChannelNumber).Select(Function(c) CType(c.Field, ucDropDownWithSearch).Items.Count).ToArray()
+                 anItems = Fields(CType(f, frmTransactionBase)).Where(Function(c) c.FieldDefinition = clsFieldComponent.FieldDefinitions.SiteNumber OrElse c.FieldDefinition = clsFieldComponent.FieldDefinitions.SamplerID OrElse c.FieldDefinition = clsFieldComponent.FieldDefinitions.ChannelNumber).Select(Function(c) CType(c.Field, ucDropDownWithSearch).Items.Count).ToArray()
                  ClickButton(f, "Cancel")
              End Sub)
-        Assert.Equal({0, 0}, anItems)
+        Assert.Equal({0, 0, 0}, anItems)
     End Sub
 
     <Fact>
