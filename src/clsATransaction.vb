@@ -15,7 +15,6 @@ Public Class clsATransaction
     Private _dialogResult As DialogResult                       '- supports responses to dialogs      
     ''' <summary>
     ''' Stays Nothing until AddTransactionLayout or the TransactionLayout setter supplies a list.
-    ''' Copy needs it to be set.
     ''' </summary>
     Private _lstTransactionLayout As List(Of clsFieldComponent.FieldDefinitions) = Nothing '- If a transaction layout is defined then the order of the fields will follow the layout
     Private _lstMapTransactionLayout As List(Of clsATransactionMap) = Nothing  ' -- The transaction can be mapped to a different transaction format dynamically
@@ -62,15 +61,16 @@ Public Class clsATransaction
     ''' <remarks></remarks>
     Public Function Copy() As clsATransaction
         ' The copy has a new key and new element keys. Assessment type, dialog mode, dialog result
-        ' and mappings are not carried over. With no layout set, the second loop throws on
-        ' Nothing.
+        ' and mappings are not carried over. With no layout set, the copy has none either.
         Dim oNewTransaction As New clsATransaction
         For Each element As clsATransactionElement In TransactionElements
             oNewTransaction.Add(element.FieldDefinition, element.Value, element.DefaultValue)
         Next
-        For Each field As clsFieldComponent.FieldDefinitions In _lstTransactionLayout
-            oNewTransaction.AddTransactionLayout(field)
-        Next
+        If _lstTransactionLayout IsNot Nothing Then
+            For Each field As clsFieldComponent.FieldDefinitions In _lstTransactionLayout
+                oNewTransaction.AddTransactionLayout(field)
+            Next
+        End If
 
         Return oNewTransaction
 
@@ -348,8 +348,8 @@ Public Class clsATransaction
         If pbSaveAsNewTransaction Then
             strTransactionKey = System.Guid.NewGuid.ToString
         Else
-            '-- Remove the transactionElements from the database
-            _deleteTransactions()
+            '-- Remove the transactionElements from the database; if that fails, write nothing
+            If Not _deleteTransactions() Then Return False
         End If
 
         oTransactionDataTable.Rows.Add(pstrTransactionKey, strTransactionKey, AssessmentType)

@@ -39,6 +39,7 @@ Public Class dlgComboBoxSearch
     Private Sub dlgComboBoxSearch_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         txbFind.Text = _strSearchString
         lbFindResults.Items.Clear()
+        OK_Button.Enabled = False
 
         For Each itm In _oItems
             lbFindResults.Items.Add(itm)
@@ -49,6 +50,7 @@ Public Class dlgComboBoxSearch
 
     Private Sub btnFind_Click(sender As System.Object, e As System.EventArgs) Handles btnFind.Click
         lbFindResults.Items.Clear()
+        OK_Button.Enabled = False
         Dim strItem As String = ""
         Dim strFind As String = txbFind.Text.ToUpper
 
@@ -63,7 +65,7 @@ Public Class dlgComboBoxSearch
     End Sub
 
     Private Sub lbFindResults_DoubleClick(sender As System.Object, e As System.EventArgs) Handles lbFindResults.DoubleClick
-        OK_Button_Click(sender, e)
+        If lbFindResults.SelectedIndex <> -1 Then OK_Button_Click(sender, e)
     End Sub
 
     Private Sub btnResetList_Click(sender As System.Object, e As System.EventArgs) Handles btnResetList.Click

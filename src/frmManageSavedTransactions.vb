@@ -112,8 +112,8 @@ Public Class frmManageSavedTransactions
         Dim blnSelected As Boolean = False
 
         Try
-            ' With an empty grid CurrentRow is Nothing; the Catch then leaves the edit fields and
-            ' _strKey as they were.
+            ' With an empty grid CurrentRow is Nothing; the Catch then clears the description and
+            ' _strKey, so Update and Delete cannot act on the row loaded before.
             _nSelectedRow = dgSavedTransactions.CurrentRow.Index
 
             txbDescription.Text = dgSavedTransactions.Item(0, _nSelectedRow).Value
@@ -130,7 +130,8 @@ Public Class frmManageSavedTransactions
             End If
 
         Catch ex As Exception
-
+            _strKey = ""
+            txbDescription.Text = ""
         End Try
 
         Return
@@ -172,15 +173,20 @@ Public Class frmManageSavedTransactions
                     MsgBox("ERROR - Load/Inactivate Transaction - Transaction could not be inactivated [" &
                            ex.Message & "] Please Call the IXDEZO Help desk and report this error", MsgBoxStyle.Critical, "Error"
                            )
+                Finally
+                    If objCommand IsNot Nothing Then objCommand.Dispose()
+                    If objQuery.DBConnection.State = ConnectionState.Open Then objQuery.DBConnection.Close()
                 End Try
 
 
                 ' The grid reloads even when the update failed. Rows are sorted by Description, so
                 ' an edited description can move its row, and the old index then points at
-                ' whatever row now sits there.
+                ' whatever row now sits there. The reload selects row 0, so the index is kept first,
+                ' and making its row the current one loads it into the edit area.
+                Dim nSelectedRow As Integer = _nSelectedRow
                 Call _loadDataGrid()
-                If dgSavedTransactions.Rows.Count > _nSelectedRow Then
-                    dgSavedTransactions.Rows(_nSelectedRow).Selected = True
+                If dgSavedTransactions.Rows.Count > nSelectedRow Then
+                    dgSavedTransactions.CurrentCell = dgSavedTransactions.Item(0, nSelectedRow)
                 Else
                     If dgSavedTransactions.Rows.Count > 0 Then
                         dgSavedTransactions.Rows(0).Selected = True
@@ -231,13 +237,17 @@ Public Class frmManageSavedTransactions
                         MsgBox("frmManageSavedTransactions.btnDelete_Click.ERROR - LManage Saved Transaction - Transaction could not be deleted [" &
                                ex.Message & "]. Please Call the IXDEZO Help desk and report this error", MsgBoxStyle.Critical, "Error"
                                )
+                    Finally
+                        If objCommand IsNot Nothing Then objCommand.Dispose()
+                        If objQuery.DBConnection.State = ConnectionState.Open Then objQuery.DBConnection.Close()
                     End Try
 
+                    Dim nSelectedRow As Integer = _nSelectedRow
                     Call _loadDataGrid()
                     ' After a delete, the rows below move up, so the same index selects the next
                     ' row. If the last row was deleted, selection falls back to row 0.
-                    If dgSavedTransactions.Rows.Count > _nSelectedRow And _nSelectedRow >= 0 Then
-                        dgSavedTransactions.Rows(_nSelectedRow).Selected = True
+                    If dgSavedTransactions.Rows.Count > nSelectedRow And nSelectedRow >= 0 Then
+                        dgSavedTransactions.CurrentCell = dgSavedTransactions.Item(0, nSelectedRow)
                     Else
                         If dgSavedTransactions.Rows.Count > 0 Then
                             dgSavedTransactions.Rows(0).Selected = True

@@ -29,8 +29,8 @@ Public Class ucTransaction
         lblTransactionType.Text = poForm.Transaction.AssessmentType
 
         Dim strTrans As String = poForm.Transaction.asDelimitedTransaction("|")
-        If strTrans.Length > 80 Then
-            ' A transaction longer than 80 characters shows its first 92 characters followed by
+        If strTrans.Length > 92 Then
+            ' A transaction longer than 92 characters shows its first 92 characters followed by
             ' "...", so a 100-character one displays 92 characters and the ellipsis.
             strTrans = Mid(strTrans, 1, 92) & "..."
         End If
@@ -39,11 +39,12 @@ Public Class ucTransaction
         If _bValidateForm Then
             Try
                 ' Status is assigned after validation returns, so a valid result always ends with
-                ' the fixed valid message in _strMessage. If validation throws, the row keeps its
-                ' default enValid status.
+                ' the fixed valid message in _strMessage. If validation throws, the row shows an
+                ' error with the exception's message.
                 Status = _oForm.ValidateTransaction(_strMessage, _oForm.Transaction, False)
             Catch ex As Exception
-                'already validated transaction when created
+                _strMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
+                Status = ValidationStates.enError
             End Try
 
         Else
@@ -91,9 +92,7 @@ Public Class ucTransaction
                 Me.BackColor = Color.LightYellow
                 btnDuplicate.Enabled = True
                 btnTransactionState.Text = "Warning"
-                ' Image.FromFile resolves this path against the current working directory at each
-                ' warning, unlike the other images taken from My.Resources.
-                btnTransactionState.Image = Image.FromFile("Resources/warning2.png")
+                btnTransactionState.Image = My.Resources.warning2
             End If
 
         End Set
@@ -165,7 +164,9 @@ Public Class ucTransaction
 
             Status = _oForm.ValidateTransaction(_strMessage, _oForm.Transaction, False)
         Catch ex As Exception
-            'transaction changed
+            Me.Cursor = Cursors.Default
+            _strMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
+            Status = ValidationStates.enError
         End Try
 
 

@@ -45,6 +45,7 @@ Public Class EntryFormTests
         Dim oMain As frmMain = StartProgramWithReferenceData()
         Dim oAgency As clsFieldComponent = Nothing
         Dim nFound As Integer
+        Dim bOkWithNoChoice As Boolean
 
         OnUi(Sub() oMain.btnNewTransaction.PerformClick(), Pick("btn1PointQualityControl"),
              Sub(f)
@@ -54,11 +55,14 @@ Public Class EntryFormTests
              Sub(f)
                  Dim lbFound As ListBox = Find(Of ListBox)(f, Function(l) True)
                  Find(Of TextBox)(f, Function(t) t.Name = "txbFind").Text = "ashford"
+                 lbFound.SelectedIndex = 0
                  ClickButton(f, "Find")
+                 bOkWithNoChoice = Find(Of Button)(f, Function(b) b.Text = "OK").Enabled
                  nFound = lbFound.Items.Count
                  lbFound.SelectedIndex = 0
                  ClickButton(f, "OK")
              End Sub, Sub(f) ClickButton(f, "Cancel"))
+        Assert.False(bOkWithNoChoice)
         Assert.Equal(1, nFound)
         Assert.Equal("0902", OnUi(Function() oAgency.Value()))
     End Sub

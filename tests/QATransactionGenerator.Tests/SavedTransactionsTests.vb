@@ -59,6 +59,25 @@ Public Class SavedTransactionsTests
     End Sub
 
     <Fact>
+    Public Sub UpdateAndDeleteInManageSavedTransactionsKeepTheChosenRow()
+        Dim oMain As frmMain = StartProgramWithReferenceData("Insert Into SavedTransactions Values ('K1', 'Alpha', 'Y'), ('K2', 'Beta', 'Y'), ('K3', 'Gamma', 'Y')")
+        Dim oManage As Form = Nothing
+        Dim fnChoose = Function(pstrButton As String) Sub(f As Form)
+                                                           oManage = f
+                                                           Dim dgSaved As DataGridView = Find(Of DataGridView)(f, Function(g) True)
+                                                           dgSaved.CurrentCell = dgSaved.Item(0, 1)
+                                                           ClickButton(f, pstrButton)
+                                                       End Sub
+        Dim fnShown = Function() OnUi(Function() Find(Of TextBox)(oManage, Function(t) t.Name = "txbDescription").Text)
+
+        OnUi(Sub() oMain.mnuManageSavedTransactions.PerformClick(), fnChoose("Update"), Answer(), Sub(f) ClickButton(f, "Close"))
+        Assert.Equal("Beta", fnShown())
+        OnUi(Sub() oMain.mnuManageSavedTransactions.PerformClick(), fnChoose("Delete"), Answer("Yes"), Sub(f) ClickButton(f, "Close"))
+        Assert.Equal("Gamma", fnShown())
+        Assert.Equal("Alpha,Gamma", QueryValue("Select Group_Concat(Description) From SavedTransactions"))
+    End Sub
+
+    <Fact>
     Public Sub AListWhoseSetWasDeletedIsSavedAsANewSet()
         Dim oMain As frmMain = StartProgramWithReferenceData()
         AddEntry(oMain, "btn1PointQualityControl", OnePointQC)

@@ -22,6 +22,15 @@ Public Class TransactionListTests
     End Sub
 
     <Fact>
+    Public Sub ARowShowsATransactionOfUpToNinetyTwoCharactersWhole()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oRow As ucTransaction = AddEntry(oMain, "btnFlowRateVerification", "ActionIndicator=I", "PerformingAgency=0901", "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "AssessmentDate=20261201", "ParameterCode=81102", "POC=1", "MonitorMethodCode=063", "ReportedUnit=061", "MonitorFlowRate=16.7", "AssessmentFlowRate=16.6")
+        Assert.Equal(82, Delimited(oRow).Length)
+        Assert.Equal(Delimited(oRow), OnUi(Function() oRow.lblTransaction.Text))
+    End Sub
+
+    <Fact>
     Public Sub AnAcceptedEditChangesTheRowAndACancelledOneDoesNot()
         Dim oMain As frmMain = StartProgramWithReferenceData()
         Dim oRow As ucTransaction = AddEntry(oMain, "btn1PointQualityControl", OnePointQC)
