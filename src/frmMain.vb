@@ -109,8 +109,8 @@ Public Class frmMain
 
 #Region "Start and end"
     ''' <summary>
-    ''' The folder of the program is the current directory, since downloads, Resources/warning2.png
-    ''' and the update details page are read relative to it. The last run's log is kept before the
+    ''' The folder of the program is the current directory, since downloads and the update
+    ''' details page are read relative to it. The last run's log is kept before the
     ''' new log replaces it, and the installed version is read before the settings are made,
     ''' because the update list they build reads it.
     ''' </summary>
