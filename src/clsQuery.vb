@@ -323,7 +323,7 @@ Public Class clsQuery
                     If Len(strValue) = 0 Then
                         strValue = dr(iColumnCount)
                     Else
-                        strValue = strValue + " (" + dr(iColumnCount) + ")"
+                        strValue = strValue & " (" & dr(iColumnCount) & ")"
                     End If
                 Next
                 ' Only one to four columns produce an item. With more than four columns, rows are
@@ -396,7 +396,7 @@ Public Class clsQuery
                     If Len(strRecordValue) = 0 Then
                         strRecordValue = drResult(iColumnCount)
                     Else
-                        strRecordValue = strRecordValue + " (" + drResult(iColumnCount) + ")"
+                        strRecordValue = strRecordValue & " (" & drResult(iColumnCount) & ")"
                     End If
                 Next
                 If Me.Columns.GetLength(0) = 1 Then
@@ -530,10 +530,11 @@ Public Class clsQuery
             End Try
             Try
                 ' Only rows in the Added state are inserted. The return value is the adapter's row
-                ' count, and any failure here yields 0 without a log entry.
+                ' count, and any failure here is logged and yields 0.
                 iTableInsertStatus = da.Update(poData)
                 da.InsertCommand.Connection.Close()
             Catch ex As Exception
+                frmMain.Log.LogError = "clsQuery.Insert(ByVal poTable As clsAReferenceTable, ByVal poData As DataTable) As Integer ex.Message [" & ex.Message & "]"
             End Try
         Catch ex As Exception
             frmMain.Log.LogError = "clsQuery.Insert(ByVal poTable As clsAReferenceTable, ByVal poData As DataTable) As Integer ex.Message [" & ex.Message & "]"

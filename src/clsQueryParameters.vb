@@ -20,11 +20,12 @@ Public Class clsQueryParameters
 
 
     ''' <summary>
-    ''' The name comes from the wrapped value's Key, and the type is marked aObject.
+    ''' The name comes from the wrapped value's Key, and its Value is kept as the aObject value.
     ''' </summary>
     Public Sub New(ByVal poQueryParameterValue As clsQueryParameterValue)
         _strParameterName = poQueryParameterValue.Key
         _oQueryParameterValue = poQueryParameterValue
+        _objValue = poQueryParameterValue.Value
         _dtParameterENUM = enumParameterDataType.aObject
     End Sub
     ''' <summary>

@@ -267,7 +267,7 @@ Public Class clsVersion
                 frmMain.Log.LogError = "clsVersion.SetVersionFromString(ByVal pstrVersion As String) ex.Message [" & ex.Message & "]"
             End Try
         Catch ex As Exception
-
+            frmMain.Log.LogError = "clsVersion.SetVersionFromString(ByVal pstrVersion As String) ex.Message [" & ex.Message & "]"
         End Try
         frmMain.Log.LogDebug = "clsVersion.SetVersionFromString(ByVal pstrVersion As String) [END]"
     End Sub
@@ -337,15 +337,15 @@ Public Class clsVersion
     End Property
 
     ''' <summary>
-    ''' Weights the parts as Major*100 + Minor*10 + Build, so 2.3.4 gives 234. CompareVersion and
-    ''' VersionSupported look only at this number, so any two versions with the same weighted sum
-    ''' count as equal.
+    ''' Weights the parts as Major*1000000 + Minor*1000 + Build, so 2.3.4 gives 2003004 and versions
+    ''' whose Minor and Build stay below 1000 keep their order. CompareVersion and VersionSupported
+    ''' look only at this number.
     ''' </summary>
     Public ReadOnly Property Version As Double
         Get
             Dim dblVersion As Double = 0
             Try
-                dblVersion = (Major * 100) + (Minor * 10) + Build
+                dblVersion = (Major * 1000000) + (Minor * 1000) + Build
             Catch ex As Exception
                 frmMain.Log.LogError = "clsVersion.UpdateApplication.Version.Get ex.Message [" & ex.Message & "]"
             End Try

@@ -31,6 +31,15 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
+    Public Sub ANewerVersionIsOfferedOverABuildOfTenAndAShortVersionIsLogged()
+        ServeUpdateSite(Sub(strSite) File.WriteAllText(Path.Combine(strSite, "QAGUpdate.txt"), "4.1.2|OPTIONAL|QAGUpdate.zip|QAG.zip|whatsnew.html|NO|4.1|4.0.12" & vbLf))
+        Dim oMain As frmMain = StartProgram("Update Version Set Minor = 0, Build = 12;")
+
+        Assert.StartsWith("Version 4.1.2 of the program is available; installed is version 4.0.12.", CheckForUpdates(oMain, 2, True)(1))
+        Assert.Contains("*ERROR*" & vbTab & "clsVersion.SetVersionFromString", File.ReadAllText(oMain.CurrentLogFile))
+    End Sub
+
+    <Fact>
     Public Sub AnUnreachableSiteIsReported()
         clsCheckForUpdates.BaseURL = "http://127.0.0.1:9/"
         Dim oMain As frmMain = StartProgram()
