@@ -56,11 +56,9 @@ Public Class clsDate
 
         AsString = _makeDateString(DateTime.Today.ToShortDateString())
     End Function
-    ''' <summary>
-    ''' This overload does not set the culture itself, so its result follows whatever short-date
-    ''' pattern the thread holds at the time.
-    ''' </summary>
     Public Shared Function AsString(ByVal pdt As Date) As String
+        _initialize()
+
         AsString = _makeDateString(pdt.ToShortDateString())
     End Function
     ''' <summary>
@@ -82,7 +80,7 @@ Public Class clsDate
         AsString = _makeDateString(pstrDate)
     End Function
     Public Shared Function AsString(ByVal pstrYear, ByVal pstrMonth, ByVal pstrDay) As String
-        AsString = _makeDateString(_zeroFill(pstrYear, 2) & "/" & _zeroFill(pstrMonth, 2) & "/" & _zeroFill(pstrDay, 2))
+        AsString = _makeDateString(_zeroFill(pstrYear, 4) & "/" & _zeroFill(pstrMonth, 2) & "/" & _zeroFill(pstrDay, 2))
     End Function
     ''' <summary>
     ''' Separators are stripped, then year, month and day are read from fixed positions 0-3, 4-5 and

@@ -751,7 +751,7 @@ Public MustInherit Class clsFieldComponent
                 strSQL = ""
 
                 ' Only a plain ComboBox is filled. For any other control TryCast gives Nothing and
-                ' the resulting exception is swallowed, as is any query failure.
+                ' the resulting exception is logged.
                 cbo = TryCast(Field, ComboBox)
                 ' Clearing before adding makes a reload replace the list. A failure after this
                 ' point leaves the list partly filled.
@@ -768,7 +768,7 @@ Public MustInherit Class clsFieldComponent
                         If Len(strSQL) = 0 Then
                             strSQL = dtRow(j)
                         Else
-                            strSQL = strSQL + " (" + dtRow(j) + ")"
+                            strSQL = strSQL + " (" + dtRow(j).ToString + ")"
                         End If
                     Next
                     ' The item value is column 0, plus column 1 when the query has more than one
@@ -783,7 +783,7 @@ Public MustInherit Class clsFieldComponent
 
             End If
         Catch ex As Exception
-
+            frmMain.Log.LogError = "clsFieldComponent._loadFromQuery() Ex [" + ex.Message + "]"
         End Try
     End Sub
     Public Overridable Sub LoadFromQuery(ByVal poQuery As clsQuery)
@@ -956,13 +956,13 @@ Public MustInherit Class clsFieldComponent
 
             If TypeOf Field Is DateTimePicker Then
                 Dim oDateTimePicker = TryCast(Field, DateTimePicker)
-                ' An 8-character value is read as yyyyMMdd and rebuilt as MM/dd/yyyy for CDate.
-                ' Any other length, including empty, sets the picker to the current time.
+                ' An 8-character value is read as yyyyMMdd. Any other length, including empty, sets
+                ' the picker to the current time.
                 If pstrValue.Length = 8 Then
                     Dim strYr = Mid(pstrValue, 1, 4)
                     Dim strMo = Mid(pstrValue, 5, 2)
                     Dim strDay = Mid(pstrValue, 7, 2)
-                    Dim v As Date = CDate(strMo + "/" + strDay + "/" + strYr)
+                    Dim v As Date = New Date(CInt(strYr), CInt(strMo), CInt(strDay))
                     oDateTimePicker.Value = v
                 Else
 
@@ -1223,7 +1223,7 @@ Public MustInherit Class clsFieldComponent
     End Property
     Public Function IsEmpty() As Boolean
         Dim bIsEmpty As Boolean = False
-        If _field.ToString.Length = 0 Then bIsEmpty = True
+        If Me.ToString.Length = 0 Then bIsEmpty = True
         Return bIsEmpty
     End Function
 

@@ -65,9 +65,9 @@ Public Class clsPepType
             If poValidationArgs.ValidationArgElements.Count = 1 Then
                 mstrValue = poValidationArgs.ValidationArgElements(0).ToString
                 ' The match ignores case, so "collocated" passes, but the value must be
-                ' exactly one of the two codes. An empty string fails here even when the field
-                ' is not required.
-                If mstrValue.ToUpper = "INDEPENDENT" Or mstrValue.ToUpper = "COLLOCATED" Then
+                ' exactly one of the two codes. An empty string passes only when the field is
+                ' not required.
+                If mstrValue.ToUpper = "INDEPENDENT" Or mstrValue.ToUpper = "COLLOCATED" Or (mstrValue.Length = 0 And Required = False) Then
                     mValidationState = frmTransactionBase.ValidationStates.enValid
                 Else
                     FieldValidationFieldValueInError = mstrValue
@@ -206,7 +206,8 @@ Public Class clsPerformingAgency
                             WarningMessage = _lbl.Text & " is blank"
                             mValidationState = frmTransactionBase.ValidationStates.enWarning
                         End If
-                    Catch
+                    Catch ex As Exception
+                        ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
                     End Try
                 Else
                     ErrorMessage = "*** Programming error Transaction cannot be validated-> [clsPerformingAgency] Invaid number of " &
@@ -279,9 +280,12 @@ Public Class clsBaseMonitorFlowRate
                 Try
                     ' The first member of ValidationArgElements collection will always be the field value
                     mstrValue = poValidationArgs.ValidationArgElements(0).ToString
-                    ' With arguments, only a non-empty value is checked. Any non-empty text,
-                    ' numeric or not, is valid, and a non-required field is always valid.
-                    If Required Then
+                    ' With arguments, non-empty text must be a number. An empty value is valid
+                    ' only when the field is not required.
+                    If mstrValue.Length > 0 And Not IsNumeric(mstrValue) Then
+                        FieldValidationFieldValueInError = mstrValue
+                        ErrorMessage = _lbl.Text & " [" & mstrValue & "] is not a number"
+                    ElseIf Required Then
                         If mstrValue.Length > 0 Then
                             mValidationState = frmTransactionBase.ValidationStates.enValid
                         Else

@@ -19,10 +19,13 @@ Public Class clsFieldRealNumber
         If e.KeyChar = "+" Then
             e.Handled = True
             If Me.Text.IndexOf("+") = -1 Then
+                Dim nCaret As Integer = Me.SelectionStart
                 If Me.Text.IndexOf("-") <> -1 Then
                     Me.Text = Me.Text.Replace("-", "+")
+                    Me.SelectionStart = nCaret
                 Else
                     Me.Text = e.KeyChar & Me.Text
+                    Me.SelectionStart = nCaret + 1
                 End If
             End If
 

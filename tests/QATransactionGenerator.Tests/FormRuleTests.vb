@@ -36,6 +36,14 @@ Public Class FormRuleTests
     End Sub
 
     <Fact>
+    Public Sub APEPDeleteNeedsNoPEPType()
+        Dim oMain As frmMain = StartProgramWithReferenceData()
+
+        Dim oRow As ucTransaction = AddEntry(oMain, "btnPerformanceEvaluationProgram", "ActionIndicator=D", "PerformingAgency=0901", "StateCodeTribalIndicator=03", "CountyCodeTribalCode=001", "SiteNumber=0001", "AssessmentDate=20261201", "ParameterCode=88101", "POC=1", "MonitorMethodCode=145", "ReportedUnit=105")
+        Assert.True(OnUi(Function() oRow.Status) = frmTransactionBase.ValidationStates.enValid, CType(oRow.TransactionForm, frmTransactionBase).ErrorMessage)
+    End Sub
+
+    <Fact>
     Public Sub APbMassOutsideItsLevelsLimitsWarnsOnTheField()
         Dim oMain As frmMain = StartProgramWithReferenceData()
         Dim lstStates As New List(Of frmTransactionBase.ValidationStates)
