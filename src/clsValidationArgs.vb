@@ -10,8 +10,8 @@ Public Class clsValidationArgs
                    Optional pbUseForValidation As Boolean = True)
         Try
 
-            Dim olsvaItem As clsValidationArgElements = New clsValidationArgElements(penTransactionElement, pstrValue, True, False, False)
-            Me._lstValidationArgElements.Add(olsvaItem)
+            Dim oValidationArgElement As clsValidationArgElements = New clsValidationArgElements(penTransactionElement, pstrValue, True, False, False)
+            Me._lstValidationArgElements.Add(oValidationArgElement)
         Catch ex As Exception
 
         End Try
