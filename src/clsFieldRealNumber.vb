@@ -5,7 +5,7 @@ Public Class clsFieldRealNumber
     ''' Only digits, '.', '-', '+' and Backspace get through, and a second '.' is refused. '+' is
     ''' never inserted where typed: it becomes a leading sign, or replaces an existing '-'.
     ''' </summary>
-    Private Sub kDown(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
+    Private Sub clsFieldRealNumber_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim strValidEntries As String = "0123456789.-+" & Chr(Keys.Back)
         Dim strValidInitialEntries As String = "+-"
         Dim bMatch As Boolean = False
