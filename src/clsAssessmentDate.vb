@@ -111,7 +111,7 @@ Public Class clsAssessmentDate
                 '* being in error when the text has been cleared
                 '***************************************************************************
                 If (Me.Required = True) Then
-                    If (Me.FieldState = FieldStates.Rendering) Then '* Temporarily set as Required Message in error - Issue #88
+                    If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
                         Dim strStoredRequiredMessage As String
 
                         strStoredRequiredMessage = Me.RequiredMessage()

@@ -92,7 +92,7 @@ Public Class clsAssessmentType
                 '* generate a required message because this field is required
                 '****************************************************************
                 If (Me.Required = True) Then
-                    If (Me.FieldState = FieldStates.Rendering) Then '* Temporarily set as Required Message in error - Issue #88
+                    If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
                         Dim strStoredRequiredMessage As String
 
                         strStoredRequiredMessage = Me.RequiredMessage()

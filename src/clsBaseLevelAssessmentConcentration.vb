@@ -227,7 +227,7 @@ Public Class clsBaseLevelAssessmentConcentration
                     ' While rendering, the required message is reassigned to itself and no
                     ' ErrorMessage is set, so a cleared field shows no error; the result still
                     ' stays enError.
-                    If (Me.FieldState = FieldStates.Rendering) Then '* Temporarily set as Required Message in error - Issue #88
+                    If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
                         Dim strStoredRequiredMessage As String
 
                         strStoredRequiredMessage = Me.RequiredMessage()
