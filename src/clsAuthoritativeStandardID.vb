@@ -19,7 +19,7 @@ Public Class clsAuthoritativeStandardID
     _lbl.Text = "Authoritative Standard ID"
     _cmb.Title = _lbl.Text
     _cmb.Items.Clear()
-    CType(_cmb, Windows.Forms.UserControl).Text = pstrDefaultValue
+    _cmb.Text = pstrDefaultValue
     _cmb.DropDownStyle = Windows.Forms.ComboBoxStyle.DropDownList
 
     Query.Table = "SRPStandards"

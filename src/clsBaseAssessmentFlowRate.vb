@@ -50,7 +50,7 @@ Public Class clsBaseAssessmentFlowRate
             Else
                 If Me.Required = True Then
                     If FieldState = FieldStates.Rendering Then
-                        Me.RequiredMessage = CStr(Me.RequiredMessage)
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage = Me.RequiredMessage
                     End If

@@ -87,7 +87,7 @@ Public Class clsBaseAssessmentMass
             Else
                 If Me.Required = True Then
                     If FieldState = FieldStates.Rendering Then
-                        Me.RequiredMessage = CStr(Me.RequiredMessage)
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage = Me.RequiredMessage
                     End If
@@ -102,7 +102,7 @@ Public Class clsBaseAssessmentMass
 
                 Try
                     strControlUIMode = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- Control UIMode P = Preview, E = Editing F = First Saved
-                    If CBool(Me.Required) Then
+                    If Me.Required Then
                         If strControlUIMode.Length > 0 Then
                             enResults = frmTransactionBase.ValidationStates.enValid
 
@@ -216,7 +216,7 @@ Public Class clsBaseAssessmentMass
 
             If _txb.IsEmpty = False Then
                 dValue = _txb.AsDouble
-                If CBool((dValue < _dLowerLimit Or dValue > _dUpperLimit)) Then
+                If dValue < _dLowerLimit Or dValue > _dUpperLimit Then
                     Dim strValidationMessage As String = ""
                     strValidationMessage = "Level " + _nLevel.ToString + " Assessment Concentration should fall within the following range:" + vbCrLf + vbCrLf
                     strValidationMessage = strValidationMessage + "Lower = [" + _dLowerLimit.ToString + "]" + vbCrLf

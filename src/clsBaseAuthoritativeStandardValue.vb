@@ -69,7 +69,7 @@ Public Class clsBaseAuthoritativeStandardValue
             Else
                 If Me.Required = True Then
                     If FieldState = FieldStates.Rendering Then
-                        Me.RequiredMessage = CStr(Me.RequiredMessage)
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage = Me.RequiredMessage
                     End If
@@ -88,7 +88,7 @@ Public Class clsBaseAuthoritativeStandardValue
                         enResults = frmTransactionBase.ValidationStates.enValid
 
                     Else
-                        If CBool(Me.Required) Then
+                        If Me.Required Then
                             enResults = frmTransactionBase.ValidationStates.enError
                             ErrorMessage = RequiredMessage
                         Else

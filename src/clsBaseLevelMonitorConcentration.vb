@@ -103,7 +103,7 @@ Public Class clsBaseLevelMonitorConcentration
             Else
                 If Required = True Then
                     If FieldState = FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         If FieldState <> FieldStates.Rendering Then ErrorMessage = RequiredMessage
                     End If

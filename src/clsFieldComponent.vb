@@ -597,7 +597,7 @@ Public MustInherit Class clsFieldComponent
     End Property
     Public ReadOnly Property FieldDefinitionAsString As String
         Get
-            Return _enFieldDefinition.ToString.ToString()
+            Return _enFieldDefinition.ToString()
         End Get
     End Property
     Public Property FieldLabel() As Label

@@ -77,7 +77,7 @@ Public Class clsNPAPType
             Else
                 If Required = True Then
                     If FieldState = FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If
