@@ -58,8 +58,6 @@ Public Class clsAssessmentDate
 
     ' Concrete class must supply the value to be published
     Public Overrides Function Value() As String
-        Dim result As String = ""
-
         ' Since only this class knows how to interperet the value as a string
         ' this logic must but in this file
         Dim pickAssessmentDate As DateTimePicker = TryCast(Field, DateTimePicker)
@@ -71,9 +69,7 @@ Public Class clsAssessmentDate
         If strMonth.Length = 1 Then strMonth = "0" + strMonth
         If strDay.Length = 1 Then strDay = "0" + strDay
 
-        result = strYear + strMonth + strDay
-
-        Return (result)
+        Return strYear + strMonth + strDay
 
     End Function
 
@@ -112,10 +108,7 @@ Public Class clsAssessmentDate
                 '***************************************************************************
                 If (Me.Required = True) Then
                     If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
-                        Dim strStoredRequiredMessage As String
-
-                        strStoredRequiredMessage = Me.RequiredMessage()
-                        Me.RequiredMessage = strStoredRequiredMessage
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage = Me.RequiredMessage()
                     End If

@@ -91,10 +91,7 @@ Public Class clsAssessmentNumber
                 '***************************************************************************
                 If (Me.Required = True) Then
                     If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
-                        Dim strStoredRequiredMessage As String
-
-                        strStoredRequiredMessage = Me.RequiredMessage()
-                        Me.RequiredMessage = strStoredRequiredMessage
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         ' Outside rendering, an empty required field is an error; during rendering
                         ' the message is only reassigned, so no error shows for cleared text.

@@ -93,10 +93,7 @@ Public Class clsAssessmentType
                 '****************************************************************
                 If (Me.Required = True) Then
                     If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
-                        Dim strStoredRequiredMessage As String
-
-                        strStoredRequiredMessage = Me.RequiredMessage()
-                        Me.RequiredMessage = strStoredRequiredMessage
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage = Me.RequiredMessage()
                     End If

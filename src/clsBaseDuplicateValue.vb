@@ -58,8 +58,7 @@ Public Class clsBaseDuplicateValue
                     ' While rendering, an empty required field still returns enError, but
                     ' ErrorMessage is left unset.
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        Dim strMessage As String = RequiredMessage
-                        RequiredMessage = strMessage
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

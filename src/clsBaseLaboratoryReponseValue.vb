@@ -60,8 +60,7 @@ Public Class clsBaseLaboratoryReponseValue
                     ' During rendering, an empty required value returns enError without setting
                     ' ErrorMessage.
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        Dim strMessage As String = RequiredMessage
-                        RequiredMessage = strMessage
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

@@ -228,10 +228,7 @@ Public Class clsBaseLevelAssessmentConcentration
                     ' ErrorMessage is set, so a cleared field shows no error; the result still
                     ' stays enError.
                     If (Me.FieldState = FieldStates.Rendering) Then '* While rendering, show the Required Message instead of an error
-                        Dim strStoredRequiredMessage As String
-
-                        strStoredRequiredMessage = Me.RequiredMessage()
-                        Me.RequiredMessage = strStoredRequiredMessage
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         If (Me.FieldState <> FieldStates.Rendering) Then
                             Me.ErrorMessage = Me.RequiredMessage()

@@ -58,8 +58,7 @@ Public Class clsBaseReplicateValue
                     ' While rendering, an empty required value returns enError but leaves
                     ' ErrorMessage untouched.
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        Dim strMessage As String = RequiredMessage
-                        RequiredMessage = strMessage
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

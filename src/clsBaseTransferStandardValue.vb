@@ -76,8 +76,7 @@ Public Class clsBaseTransferStandardValue
             Else
                 If Me.Required = True Then
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        Dim strMessage As String = RequiredMessage
-                        RequiredMessage = strMessage
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

@@ -71,8 +71,7 @@ Public Class clsCylinderCertifiedConcentration
                     ' While rendering, no ErrorMessage is set, so an empty required field shows no
                     ' error yet. The result is still enError.
                     If Me.FieldState = FieldStates.Rendering Then
-                        Dim sRequired As String = CType(RequiredMessage, String)
-                        RequiredMessage = sRequired
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

@@ -69,8 +69,7 @@ Public Class clsCylinderID
                     ' While rendering, no ErrorMessage is set for an empty required field. The
                     ' result is still enError.
                     If Me.FieldState = FieldStates.Rendering Then
-                        Dim sRequired As String = CType(RequiredMessage, String)
-                        RequiredMessage = sRequired
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

@@ -500,8 +500,7 @@ Public MustInherit Class clsFieldComponent
     End Property
     Public Property ErrorMessage
         Get
-            Dim strValue As String = _strErrorMsg
-            Return strValue
+            Return _strErrorMsg
         End Get
         Set(value)
             _strErrorMsg = value
@@ -515,8 +514,7 @@ Public MustInherit Class clsFieldComponent
                 ' this restores the Required icon and Tag, and it sets visibility from Required.
                 If Required = True Then
                     If _enFieldValidationStatus = ValidationStates.enValid Then
-                        Dim strValue As String = RequiredMessage
-                        RequiredMessage = strValue
+                        RequiredMessage = RequiredMessage
                     End If
                 End If
                 ' An empty message writes the backing field directly, so the status becomes
@@ -962,8 +960,7 @@ Public MustInherit Class clsFieldComponent
                     Dim strYr = Mid(pstrValue, 1, 4)
                     Dim strMo = Mid(pstrValue, 5, 2)
                     Dim strDay = Mid(pstrValue, 7, 2)
-                    Dim v As Date = New Date(CInt(strYr), CInt(strMo), CInt(strDay))
-                    oDateTimePicker.Value = v
+                    oDateTimePicker.Value = New Date(CInt(strYr), CInt(strMo), CInt(strDay))
                 Else
 
                     oDateTimePicker.Value = Date.Now

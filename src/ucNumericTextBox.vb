@@ -178,8 +178,7 @@ Public Class ucNumericTextBox
 
     Public Overloads Property Width As Integer
         Get
-            Dim nWidth As Integer = MyBase.Width
-            Return nWidth
+            Return MyBase.Width
         End Get
         Set(value As Integer)
             MyBase.Width = value
