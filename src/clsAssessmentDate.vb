@@ -122,7 +122,6 @@ Public Class clsAssessmentDate
 
             Try
                 Dim strAssessmentDate As String = ""
-                Dim dt As DataTable = Nothing
 
                 ' Exactly one element, the assessment date text, is expected; any other count ends
                 ' in enError.

@@ -254,7 +254,6 @@ Public Class clsBaseLevelAssessmentConcentration
                     Dim strAssessmentDate As String = frmMain.SystemSettings.FormatDateFromString(poValidationArgs.ValidationArgElements(2).ToString())
                     Dim strLevelMonitorConcentration As String = poValidationArgs.ValidationArgElements(3).ToString()
                     Dim strAssessmentConcentration As String = poValidationArgs.ValidationArgElements(4).ToString()
-                    Dim dLevelMonitorConcentration As Double = 0
                     Dim dt As DataTable = Nothing
 
                     ' If any of these three is empty no lookup runs, dt stays Nothing and the

@@ -116,9 +116,6 @@ Public Class clsBaseLevelMonitorConcentration
         Else   '  We have optional arguments and off the rip
             '   not sure of when we can use long form
             Try
-                Dim strValue2Validate As String = ""
-                Dim dtblValues As DataTable = Nothing
-
                 ' The long form expects exactly one element. It only checks that the value is
                 ' present, not that it is a number.
                 If poValidationArgs.ValidationArgElements.Count = 1 Then

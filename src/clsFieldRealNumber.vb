@@ -7,8 +7,6 @@ Public Class clsFieldRealNumber
     ''' </summary>
     Private Sub clsFieldRealNumber_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim strValidEntries As String = "0123456789.-+" & Chr(Keys.Back)
-        Dim strValidInitialEntries As String = "+-"
-        Dim bMatch As Boolean = False
 
         If strValidEntries.IndexOf(e.KeyChar) = -1 Then
             e.Handled = True

@@ -19,8 +19,6 @@ Public Class ucNumericTextBox
     Private Sub txb_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txb.KeyPress
         ' Only allow characters valid for a numerical value
         Dim strValidChars As String = "0123456789-+" & vbBack
-        Dim strNegativeChar As String = "+-"
-        Dim bMinusAllowed As Boolean = False
 
         If _bIntegerOnly = False Then
             strValidChars = strValidChars & "."
