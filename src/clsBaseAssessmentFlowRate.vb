@@ -63,18 +63,18 @@ Public Class clsBaseAssessmentFlowRate
             ' Exactly two arguments are expected; any other count returns enError with a
             ' programming-error message.
             If poValidationArgs.ValidationArgElements.Count = 2 Then
-                Dim strControlUIMode As String = ""
+                Dim strActionIndicator As String = ""
 
-                Dim strDefaultingMode As String = ""
+                Dim strFlowRate As String = ""
 
                 Try
-                    strControlUIMode = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- Control UIMode P = Preview, E = Editing F = First Saved
-                    strDefaultingMode = poValidationArgs.ValidationArgElements.Item(1).ToString '-- DM1 = Defaults, EV = Errored Field, WV = Warning Field, AF = All Fields
-                    ' Only input mode "I" needs the second argument to hold text; every other mode
-                    ' is valid.
-                    If strControlUIMode = "I" Then  '-- We are displaying in Input Mode so check for fields needing to be input
+                    strActionIndicator = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- The action indicator: I, U or D
+                    strFlowRate = poValidationArgs.ValidationArgElements.Item(1).ToString '-- The value of this field
+                    ' Only action indicator "I" needs the second argument to hold text; every other
+                    ' indicator is valid.
+                    If strActionIndicator = "I" Then  '-- An inserted assessment needs the flow rate entered
 
-                        If strDefaultingMode.Length > 0 Then
+                        If strFlowRate.Length > 0 Then
                             enResults = frmTransactionBase.ValidationStates.enValid
                             FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
                         Else

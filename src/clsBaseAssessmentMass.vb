@@ -98,12 +98,12 @@ Public Class clsBaseAssessmentMass
         Else
 
             If poValidationArgs.ValidationArgElements.Count = 1 Then
-                Dim strControlUIMode As String = ""
+                Dim strValue As String = ""
 
                 Try
-                    strControlUIMode = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- Control UIMode P = Preview, E = Editing F = First Saved
+                    strValue = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- The value of this field
                     If Me.Required Then
-                        If strControlUIMode.Length > 0 Then
+                        If strValue.Length > 0 Then
                             enResults = frmTransactionBase.ValidationStates.enValid
 
                         Else

@@ -80,11 +80,11 @@ Public Class clsBaseAuthoritativeStandardValue
         Else
 
             If poValidationArgs.ValidationArgElements.Count = 1 Then
-                Dim strControlUIMode As String = ""
+                Dim strCheckValue As String = ""
 
                 Try
-                    strControlUIMode = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- Control UIMode P = Preview, E = Editing F = First Saved
-                    If strControlUIMode.Length > 0 Then
+                    strCheckValue = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- The value of this field
+                    If strCheckValue.Length > 0 Then
                         enResults = frmTransactionBase.ValidationStates.enValid
 
                     Else

@@ -86,14 +86,14 @@ Public Class clsCylinderCertifiedConcentration
             ' needs a non-empty value, so ("I", "") fails with RequiredMessage and any other code
             ' passes.
             If poValidationArgs.ValidationArgElements.Count = 2 Then    '2.
-                Dim strFieldName As String = ""                                           ' 1st parameter is the field name
-                Dim strChange As String = ""                                              ' 2nd parameter is the string to test
+                Dim strActionIndicator As String = ""                                     ' 1st parameter is the action indicator
+                Dim strValue As String = ""                                               ' 2nd parameter is the string to test
                 Try
-                    strFieldName = poValidationArgs.ValidationArgElements(0).ToString()
-                    strChange = poValidationArgs.ValidationArgElements(1).ToString()
+                    strActionIndicator = poValidationArgs.ValidationArgElements(0).ToString()
+                    strValue = poValidationArgs.ValidationArgElements(1).ToString()
 
-                    If strFieldName = "I" Then
-                        If strChange.Length > 0 Then
+                    If strActionIndicator = "I" Then
+                        If strValue.Length > 0 Then
                             renValidationState = frmTransactionBase.ValidationStates.enValid
                             MyBase.FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
                         Else

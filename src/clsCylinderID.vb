@@ -81,11 +81,11 @@ Public Class clsCylinderID
             ' Scrub mode expects exactly one element, the value itself. Any non-empty value
             ' passes. An empty one fails, with FieldValidationStatus left unchanged.
             If poValidationArgs.ValidationArgElements.Count = 1 Then    '2.
-                Dim strFieldName As String = ""                                           ' 1st parameter is the value to test
+                Dim strValue As String = ""                                               ' 1st parameter is the value to test
                 Try
-                    strFieldName = poValidationArgs.ValidationArgElements(0).ToString()
+                    strValue = poValidationArgs.ValidationArgElements(0).ToString()
 
-                    If strFieldName.Length > 0 Then
+                    If strValue.Length > 0 Then
                         renValidationState = frmTransactionBase.ValidationStates.enValid
                         MyBase.FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
                     Else
