@@ -41,13 +41,13 @@ Public Class clsBaseAssessmentMass
 
         '-- Define the label component
         addControl(_lbl, _txb)
-        Dim pstrLevel As String = ""
+        Dim strLevel As String = ""
         _nLevel = pnLevel
 
         If _nLevel = -1 Then
         Else
             Try
-                pstrLevel = _nLevel.ToString
+                strLevel = _nLevel.ToString
             Catch ex As Exception
             End Try
         End If
@@ -62,7 +62,7 @@ Public Class clsBaseAssessmentMass
         Me.IsGrowable = False
         Me.RequiredMessage = ("Assessment Mass " + _nLevel.ToString + " is Required")
 
-        _strDefaultMessage = "The value of the known gas standard concentration in Audit Level " + pstrLevel
+        _strDefaultMessage = "The value of the known gas standard concentration in Audit Level " + strLevel
         Me.Message = _strDefaultMessage
 
 

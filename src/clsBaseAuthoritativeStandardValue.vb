@@ -9,35 +9,35 @@ Public Class clsBaseAuthoritativeStandardValue
     Private _nLevel As Integer = -1
 
     ''' <summary>
-    ''' pnValue is the level. With the default -1, the names, label and required message get no
+    ''' With the default level of -1, the names, label and required message get no
     ''' number suffix.
     ''' </summary>
-    Public Sub New(ByVal penFieldDefinition As clsFieldComponent.FieldDefinitions, Optional ByVal pnValue As Integer = -1, Optional ByVal pstrDefaultValue As String = "")
+    Public Sub New(ByVal penFieldDefinition As clsFieldComponent.FieldDefinitions, Optional ByVal pnLevel As Integer = -1, Optional ByVal pstrDefaultValue As String = "")
         MyBase.New(penFieldDefinition, pstrDefaultValue, True, 1)
 
         '-- Define the label component
         addControl(_lbl, _txb)
-        _nLevel = pnValue
+        _nLevel = pnLevel
 
-        Dim strValue As String = ""
+        Dim strLevel As String = ""
 
-        If pnValue = -1 Then
+        If pnLevel = -1 Then
         Else
             Try
-                strValue = pnValue.ToString
+                strLevel = pnLevel.ToString
             Catch ex As Exception
             End Try
         End If
 
 
-        _lbl.Name = "lblAuthoritativeStandardValue" + strValue
-        _txb.Name = "txbTransferAuthoritativeValue" + strValue
-        _lbl.Text = (("Authoritative Standard Value " + strValue))
+        _lbl.Name = "lblAuthoritativeStandardValue" + strLevel
+        _txb.Name = "txbTransferAuthoritativeValue" + strLevel
+        _lbl.Text = (("Authoritative Standard Value " + strLevel))
         _txb.Text = pstrDefaultValue
         _txb.Width = 70
         Me.Width = 70
         Me.IsGrowable = False
-        Me.RequiredMessage = ("Authoritative Standard Value " + strValue + " is Required")
+        Me.RequiredMessage = ("Authoritative Standard Value " + strLevel + " is Required")
         Me.Message = "Measurement from the instrument being assessed"
 
 

@@ -8,30 +8,30 @@ Public Class clsBaseTransferStandardValue
     Private _txb As New ucNumericTextBox
     Private _nLevel As Integer = -1
 
-    Sub New(ByVal penFieldDefinition As clsFieldComponent.FieldDefinitions, Optional ByVal pnValue As Integer = -1, Optional ByVal pstrDefaultValue As String = "")
+    Sub New(ByVal penFieldDefinition As clsFieldComponent.FieldDefinitions, Optional ByVal pnLevel As Integer = -1, Optional ByVal pstrDefaultValue As String = "")
         MyBase.New(penFieldDefinition, pstrDefaultValue, True, 1)
 
 
         addControl(_lbl, _txb)
-        _nLevel = pnValue
+        _nLevel = pnLevel
 
-        Dim strValue As String = ""
+        Dim strLevel As String = ""
 
         ' With the default of -1 no suffix is added, so the names become
         ' "lblTransferStandardValue" and "txbTransferStandardValue" and the label has no number.
         ' Level 5 gives "txbTransferStandardValue5".
-        If pnValue <> -1 Then
+        If pnLevel <> -1 Then
             Try
-                strValue = pnValue.ToString
+                strLevel = pnLevel.ToString
             Catch ex As Exception
 
             End Try
         End If
 
-        _lbl.Name = "lblTransferStandardValue" & strValue
-        _txb.Name = "txbTransferStandardValue" & strValue
+        _lbl.Name = "lblTransferStandardValue" & strLevel
+        _txb.Name = "txbTransferStandardValue" & strLevel
 
-        _lbl.Text = "Transfer Standard Value " & strValue
+        _lbl.Text = "Transfer Standard Value " & strLevel
         _txb.Text = pstrDefaultValue
         _txb.Width = 70
 
@@ -39,7 +39,7 @@ Public Class clsBaseTransferStandardValue
 
         Me.IsGrowable = False
 
-        Me.RequiredMessage = "Transfer Standard Value " & strValue & " is Required"
+        Me.RequiredMessage = "Transfer Standard Value " & strLevel & " is Required"
         Me.Message = "Measurement from the instrument being assessed"
 
 
