@@ -41,15 +41,15 @@ Public Class clsAuthoritativeStandardID
   Public Overrides Function Value() As String
 
     Dim i As Integer = -1
-    Dim l As clsListValueText
+    Dim oListValueText As clsListValueText
     Dim str As String = ""
 
     Try
       i = _cmb.SelectedIndex
       If i = -1 Then
       Else
-        l = TryCast(_cmb.Items(i), clsListValueText)
-        str = l.Value1
+        oListValueText = TryCast(_cmb.Items(i), clsListValueText)
+        str = oListValueText.Value1
       End If
     Catch e As Exception
     End Try

@@ -370,7 +370,7 @@ Public MustInherit Class clsFieldComponent
     End Sub
     Public Sub _cmbSelectedIndexChanged(sender As Object, e As System.EventArgs)
         Dim oValidationArgs As New clsValidationArgs()
-        Dim oCombobox2 As Object
+        Dim oComboBox As Object
 
         ' While rendering, no change is recorded and nothing cascades, so loading defaults and
         ' stored values does not trigger validation.
@@ -378,26 +378,26 @@ Public MustInherit Class clsFieldComponent
             Dim oControlToValidateAgainst As clsFieldComponent
             Dim oRestrictToObject As clsFieldComponent
 
-            oCombobox2 = Nothing
-            If TypeOf Field Is ComboBox Then oCombobox2 = TryCast(Field, ComboBox)
-            If TypeOf Field Is ucDropDownWithSearch Then oCombobox2 = TryCast(Field, ucDropDownWithSearch)
+            oComboBox = Nothing
+            If TypeOf Field Is ComboBox Then oComboBox = TryCast(Field, ComboBox)
+            If TypeOf Field Is ucDropDownWithSearch Then oComboBox = TryCast(Field, ucDropDownWithSearch)
 
             If TypeOf Field Is ComboBox Or TypeOf Field Is ucDropDownWithSearch Then
                 Dim strValue1 As String = ""
                 Dim strValue2 As String = ""
 
                 _enFieldState = FieldStates.Changed
-                If oCombobox2.SelectedItem Is Nothing = False Then
+                If oComboBox.SelectedItem Is Nothing = False Then
                     Try
                         ' Selecting a real item returns the list to DropDownList, which undoes the
                         ' DropDown style SetValue uses to show a rejected value.
-                        oCombobox2.DropDownStyle = ComboBoxStyle.DropDownList
+                        oComboBox.DropDownStyle = ComboBoxStyle.DropDownList
                         FieldValidationStatus = ValidationStates.enValid
                         ValidMessage = _lbl.Text + " is valid"
                         ' Dependent fields always receive Value1, whatever KeyFieldIndex says. Any
                         ' exception in this block leaves both values empty.
-                        strValue1 = CType(oCombobox2.SelectedItem, clsListValueText).Value1
-                        strValue2 = CType(oCombobox2.SelectedItem, clsListValueText).Value2
+                        strValue1 = CType(oComboBox.SelectedItem, clsListValueText).Value1
+                        strValue2 = CType(oComboBox.SelectedItem, clsListValueText).Value2
                     Catch ex As Exception
                         strValue1 = ""
                         strValue2 = ""

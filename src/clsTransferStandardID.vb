@@ -51,7 +51,7 @@ Public Class clsTransferStandardID
             End If
         Else
 
-            Dim strA As String = ""
+            Dim strTransferStandardID As String = ""
 
             ' Needs exactly one element. An empty value gets RequiredMessage whether or not the
             ' field is Required.
@@ -59,9 +59,9 @@ Public Class clsTransferStandardID
                 With poValidationArgs
                     ' If an exception occurs, enRetVal stays at enError.
                     Try
-                        strA = .ValidationArgElements.Item(0).ToString
+                        strTransferStandardID = .ValidationArgElements.Item(0).ToString
 
-                        If strA.Length > 0 Then
+                        If strTransferStandardID.Length > 0 Then
                             enRetVal = frmTransactionBase.ValidationStates.enValid
                         Else
                             enRetVal = frmTransactionBase.ValidationStates.enError

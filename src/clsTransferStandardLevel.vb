@@ -59,43 +59,43 @@ Inherits clsFieldComponent
         Else
             ' Element 0 is the authoritative standard level and element 1 is the transfer standard
             ' level, in that order. Exactly two elements are expected.
-            Dim strA As String = ""
-            Dim strB As String = ""
+            Dim strAuthoritativeStandardLevel As String = ""
+            Dim strTransferStandardLevel As String = ""
             ' -1 marks "not parsed". If either CInt fails, the comparison is skipped and the
             ' result stays enError. A value that really is -1 looks the same as a failure.
-            Dim intA As Integer = -1
-            Dim intB As Integer = -1
+            Dim intAuthoritativeStandardLevel As Integer = -1
+            Dim intTransferStandardLevel As Integer = -1
 
             If poValidationArgs.ValidationArgElements.Count = 2 Then
                 Try
-                    strA = poValidationArgs.ValidationArgElements.Item(0).ToString
-                    strB = poValidationArgs.ValidationArgElements.Item(1).ToString
+                    strAuthoritativeStandardLevel = poValidationArgs.ValidationArgElements.Item(0).ToString
+                    strTransferStandardLevel = poValidationArgs.ValidationArgElements.Item(1).ToString
 
                     Try
 
-                        intA = CInt(strA)
-                        intB = CInt(strB)
+                        intAuthoritativeStandardLevel = CInt(strAuthoritativeStandardLevel)
+                        intTransferStandardLevel = CInt(strTransferStandardLevel)
 
                     Catch ex As Exception
 
                     End Try
 
-                    If intA <> -1 And intB <> -1 Then
+                    If intAuthoritativeStandardLevel <> -1 And intTransferStandardLevel <> -1 Then
                         ' For example, authoritative 2 and transfer 3 is valid, and 2 and 2 is
                         ' valid, but authoritative 3 and transfer 2 is an error.
-                        If intB >= intA Then
+                        If intTransferStandardLevel >= intAuthoritativeStandardLevel Then
                             enRetVal = frmTransactionBase.ValidationStates.enValid
                         Else
                             enRetVal = frmTransactionBase.ValidationStates.enError
                             Me.ErrorMessage = "Transfer Standard Level Must be Greater or Equal To Authoritative Standard.  " _
-                            & "Transfer Stanard Level = [" & strB & "] Authoritative Standard Level = [" & strA & "]"
+                            & "Transfer Stanard Level = [" & strTransferStandardLevel & "] Authoritative Standard Level = [" & strAuthoritativeStandardLevel & "]"
 
                         End If
                     End If
 
                     ' An unparsed transfer level on a Required field gets RequiredMessage instead
                     ' of the comparison message.
-                    If Me.Required And intB = -1 Then
+                    If Me.Required And intTransferStandardLevel = -1 Then
                         Me.ErrorMessage = Me.RequiredMessage
                     End If
 

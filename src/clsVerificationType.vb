@@ -30,14 +30,14 @@ Public Class clsVerificationType
     End Sub
     Public Overrides Function Value() As String
         Dim intIndex As Integer = -1
-        Dim olvtr As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim strRet As String = ""
         Try
             intIndex = _cmb.SelectedIndex
             ' With nothing selected, Value returns an empty string.
             If intIndex <> -1 Then
-                olvtr = TryCast(_cmb.Items(intIndex), clsListValueText)
-                strRet = olvtr.Value1
+                oListValueText = TryCast(_cmb.Items(intIndex), clsListValueText)
+                strRet = oListValueText.Value1
             End If
 
         Catch ex As Exception
