@@ -56,7 +56,7 @@ Public Class clsBaseMonitorMethodCode
     End Sub
 
     Public Overrides Function Value() As String
-        Dim lstListValueText As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim intSelectedIndex As Integer = -1
         Dim strMonitorMethodCode As String = ""
         Try
@@ -64,8 +64,8 @@ Public Class clsBaseMonitorMethodCode
             ' item also returns an empty string, with no message.
             intSelectedIndex = _cmb.SelectedIndex
             If intSelectedIndex <> -1 Then
-                lstListValueText = TryCast(_cmb.Items.Item(intSelectedIndex), clsListValueText)
-                strMonitorMethodCode = lstListValueText.Value4
+                oListValueText = TryCast(_cmb.Items.Item(intSelectedIndex), clsListValueText)
+                strMonitorMethodCode = oListValueText.Value4
             End If
         Catch ex As Exception
             'Do Nothing.

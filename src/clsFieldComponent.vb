@@ -741,12 +741,12 @@ Public MustInherit Class clsFieldComponent
         Dim dt As DataTable
         Dim j As Integer
         Dim cbo As ComboBox
-        Dim strSQL As String
+        Dim strDisplayText As String
 
         Try
             dt = _oQuery.Execute
             If IsNothing(dt) = False Then
-                strSQL = ""
+                strDisplayText = ""
 
                 ' Only a plain ComboBox is filled. For any other control TryCast gives Nothing and
                 ' the resulting exception is logged.
@@ -759,22 +759,22 @@ Public MustInherit Class clsFieldComponent
                 ' The display text is the first column followed by each further column in
                 ' parentheses. For columns A, B and C it is "A (B) (C)".
                 For Each dtRow As DataRow In dt.Rows
-                    strSQL = ""
+                    strDisplayText = ""
                     ' The column count comes from the query's Columns, not from the returned
                     ' table.
                     For j = 0 To _oQuery.Columns.GetLength(0) - 1
-                        If Len(strSQL) = 0 Then
-                            strSQL = dtRow(j)
+                        If Len(strDisplayText) = 0 Then
+                            strDisplayText = dtRow(j)
                         Else
-                            strSQL = strSQL + " (" + dtRow(j).ToString + ")"
+                            strDisplayText = strDisplayText + " (" + dtRow(j).ToString + ")"
                         End If
                     Next
                     ' The item value is column 0, plus column 1 when the query has more than one
                     ' column.
                     If _oQuery.Columns.GetLength(0) = 1 Then
-                        cbo.Items.Add(New clsListValueText(dtRow(0), strSQL))
+                        cbo.Items.Add(New clsListValueText(dtRow(0), strDisplayText))
                     Else
-                        cbo.Items.Add(New clsListValueText(dtRow(0), dtRow(1), strSQL))
+                        cbo.Items.Add(New clsListValueText(dtRow(0), dtRow(1), strDisplayText))
                     End If
 
                 Next
@@ -1167,7 +1167,7 @@ Public MustInherit Class clsFieldComponent
         End Set
     End Property
 #End Region
-#Region "Boolean Values"
+#Region "Class Instance Variables"
     Private _bReadOnly As Boolean = False
     Private _strCustomWarningMessage As String = ""
     Private _strCustomMessage As String = ""
