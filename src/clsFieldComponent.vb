@@ -990,7 +990,6 @@ Public MustInherit Class clsFieldComponent
             ' An empty warning only stores the text, and the icon, Tag and status stay as they
             ' were.
             If _strWarningMessage.Length > 0 Then
-                _strWarningMessage = value
                 _btnFieldState.Visible = True
                 _btnFieldState.Image = My.Resources.warning2
                 _btnFieldState.Tag = ControlStates.Warning
