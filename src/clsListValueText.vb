@@ -81,7 +81,7 @@ Public Class clsListValueText
     ''' Add osprey values to this id value list
     ''' Note the order in which these are added must match
     ''' the expected order of the value returned on the call to the 
-    ''' lot(x) propoerty
+    ''' Value(x) function
     ''' </summary>
     ''' <param name="pstrValue"></param>
     Public Sub Add(ByVal pstrValue As String)
