@@ -20,7 +20,7 @@ Public Class clsAssessmentMethodCode
     _lbl.Text = "Assessment Method Code"
     _cmb.Title = _lbl.Text
     _cmb.DropDownStyle = Windows.Forms.ComboBoxStyle.DropDownList
-    CType(_cmb, Windows.Forms.UserControl).Text = pstrDefaultValue
+    _cmb.Text = pstrDefaultValue
     _cmb.Items.Clear()
 
     ' System methodologies load first. The second query then adds methodologies only for parameter

@@ -196,7 +196,7 @@ Public Class clsPOC
                     If Required = True Then
                         If FieldState = FieldStates.Rendering Then
                             'The error message will be replaced by the required message when validate is called and FieldState goes to FieldStates.Validate
-                            RequiredMessage = CStr(RequiredMessage)
+                            RequiredMessage = RequiredMessage
                         Else
                             'Sets the error message equal to the Required Message
                             ErrorMessage = RequiredMessage

@@ -78,7 +78,7 @@ Public Class clsPQAO
                     ' While the form is rendering, an empty required field still returns
                     ' enError, but no error message is shown.
                     If (Me.FieldState = FieldStates.Rendering) Then
-                        Me.RequiredMessage = CStr(Me.RequiredMessage)
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage() = Me.RequiredMessage
                     End If

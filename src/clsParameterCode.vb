@@ -567,7 +567,7 @@ Public Class clsParameterCode
                         ' While the form is rendering, an empty required field sets no
                         ' ErrorMessage, so nothing is shown yet, but the result is still enError.
                         If FieldState = FieldStates.Rendering Then
-                            RequiredMessage = CStr(RequiredMessage)
+                            RequiredMessage = RequiredMessage
                         Else
                             ErrorMessage = RequiredMessage
                         End If

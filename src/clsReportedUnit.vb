@@ -41,7 +41,7 @@ Public Class clsReportedUnit
         cmb.DropDownStyle = ComboBoxStyle.DropDownList
         cmb.Name = "cmbUnits"
         cmb.Items.Clear()
-        DirectCast(cmb, UserControl).Text = pstrDefaultValue
+        cmb.Text = pstrDefaultValue
         Dim strError As String = ""
         ' these are the default values Instantiated when an object of this class is created
         Query.Table = "Units"
@@ -144,7 +144,7 @@ Public Class clsReportedUnit
             Else
                 If Required = True Then
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         If FieldValidationStatus = frmTransactionBase.ValidationStates.enError Then
                             ' Reuses the value rejected by the last argument-based validation to

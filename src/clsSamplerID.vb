@@ -131,7 +131,7 @@ Public Class clsSamplerID
                     ' While the form is rendering, an empty required field sets no ErrorMessage,
                     ' but the result still stays enError.
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

@@ -171,7 +171,7 @@ Public Class clsSiteNumber
                 Else
                     If [Required] = True Then
                         If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                            RequiredMessage = CStr(RequiredMessage)
+                            RequiredMessage = RequiredMessage
                         Else
                             ErrorMessage = RequiredMessage
                         End If

@@ -101,7 +101,7 @@ Public Class clsStateCodeTribalIndicator
                     'Validation against rules for Transaction entry form
                     If [Required] = True Then
                         If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                            RequiredMessage = CStr(RequiredMessage)
+                            RequiredMessage = RequiredMessage
                         Else
                             ErrorMessage = RequiredMessage
                         End If
