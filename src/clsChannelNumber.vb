@@ -167,8 +167,7 @@ Public Class clsChannelNumber
             Else
                 If Me.Required = True Then
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        Dim strMessage As String = RequiredMessage
-                        RequiredMessage = strMessage
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If

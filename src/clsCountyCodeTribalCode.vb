@@ -122,8 +122,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                         ' No ErrorMessage is set while rendering, so an empty new field shows no
                         ' error, but the result is still enError.
                         If FieldState = FieldStates.Rendering Then
-                            Dim lstr As String = RequiredMessage
-                            Me.RequiredMessage = lstr
+                            Me.RequiredMessage = RequiredMessage
                         Else
                             Me.ErrorMessage = RequiredMessage
                         End If
