@@ -44,7 +44,6 @@ Public Class clsPQAO
     Public Overrides Function Value() As String
         Dim lngIndex As Integer = -1
         Dim lstrValue As String = ""
-        Dim lstrText As String = ""
 
         Try
             lngIndex = _cmb.SelectedIndex

@@ -42,7 +42,6 @@ Public Class clsReportedUnit
         cmb.Name = "cmbUnits"
         cmb.Items.Clear()
         cmb.Text = pstrDefaultValue
-        Dim strError As String = ""
         ' these are the default values Instantiated when an object of this class is created
         Query.Table = "Units"
 

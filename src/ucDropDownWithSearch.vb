@@ -110,7 +110,6 @@ Public Class ucDropDownWithSearch
                 _nDefaultControlWidth = value
             End If
             MyBase.Width = value
-            Dim nTextBoxWidth As Integer = -1
 
             Try
                 ' Calculate new width of all controls on this user control
