@@ -72,19 +72,19 @@ Public Class clsAssessmentMethodCode
   Public Overrides Function Value() As String
 
     Dim i As Integer = -1
-    Dim l As clsListValueText
-    Dim str As String = ""
+    Dim oListValueText As clsListValueText
+    Dim strValue As String = ""
 
     Try
       i = _cmb.SelectedIndex
       If i = -1 Then
       Else
-        l = TryCast(_cmb.Items(i), clsListValueText)
-        str = l.Value3
+        oListValueText = TryCast(_cmb.Items(i), clsListValueText)
+        strValue = oListValueText.Value3
       End If
     Catch e As Exception
     End Try
-    Return str
+    Return strValue
   End Function
 
   ''' <summary>
