@@ -41,14 +41,14 @@ Public Class clsProducerID
     ''' item is not a clsListValueText and the cast throws.
     ''' </summary>
     Public Overrides Function Value() As String
-        Dim o As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim nIndex As Integer = -1
         Dim strValue As String = ""
         Try
             nIndex = _cmb.SelectedIndex
             If Not (nIndex = -1) Then
-                o = CType(_cmb.Items.Item(nIndex), clsListValueText)
-                strValue = o.Value1
+                oListValueText = CType(_cmb.Items.Item(nIndex), clsListValueText)
+                strValue = oListValueText.Value1
             End If
         Catch ex As Exception
 
@@ -65,14 +65,14 @@ Public Class clsProducerID
     ''' </param>
     ''' <returns>enValid if entry is valid; otherwise enError</returns>
     Public Overrides Function Validate(Optional poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
-        ' v starts as enError, and only the explicit success branches change it. When a required
-        ' entry is empty, no error text is raised while the field is Rendering, but enError is
-        ' still returned.
-        Dim v As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
+        ' enValidationStatus starts as enError, and only the explicit success branches change it.
+        ' When a required entry is empty, no error text is raised while the field is Rendering, but
+        ' enError is still returned.
+        Dim enValidationStatus As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
 
         If poValidationArgs Is Nothing Then
             If _cmb.SelectedIndex > -1 Then
-                v = frmTransactionBase.ValidationStates.enValid
+                enValidationStatus = frmTransactionBase.ValidationStates.enValid
                 ValidMessage = "Producer ID is Valid"
                 FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
             Else
@@ -83,7 +83,7 @@ Public Class clsProducerID
                         ErrorMessage = RequiredMessage
                     End If
                 Else
-                    v = frmTransactionBase.ValidationStates.enValid
+                    enValidationStatus = frmTransactionBase.ValidationStates.enValid
                 End If
             End If
         Else
@@ -94,7 +94,7 @@ Public Class clsProducerID
                 Dim strProducerID As String = ""
                 Dim dt As DataTable = Nothing
 
-                ' Any exception below leaves v at enError with its message.
+                ' Any exception below leaves the result at enError with its message.
                 Try
                     strProducerID = poValidationArgs.ValidationArgElements.Item(0).ToString()
                     If strProducerID.Length > 0 Then
@@ -107,7 +107,7 @@ Public Class clsProducerID
                         ' Validity rests only on Execute returning a table, not on how many rows
                         ' it holds.
                         If dt IsNot Nothing Then
-                            v = frmTransactionBase.ValidationStates.enValid
+                            enValidationStatus = frmTransactionBase.ValidationStates.enValid
                             FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
                         Else
                             FieldValidationStatus = frmTransactionBase.ValidationStates.enError
@@ -132,6 +132,6 @@ Public Class clsProducerID
                                     " please contact the Help Desk at: helpdesk@support.example"
             End If
         End If
-        Return v
+        Return enValidationStatus
     End Function
 End Class
