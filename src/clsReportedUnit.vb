@@ -113,15 +113,15 @@ Public Class clsReportedUnit
     ''' </summary>
     Public Overrides Function Value() As String
         Dim i As Integer = -1
-        Dim strListValueText As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim strResult As String = ""
         Try
             i = cmb.SelectedIndex()
             If i <> -1 Then
                 ' An item that is not a clsListValueText gives Nothing here; the resulting
                 ' exception is caught and an empty string is returned.
-                strListValueText = TryCast(cmb.Items(i), clsListValueText)
-                strResult = strListValueText.Value2
+                oListValueText = TryCast(cmb.Items(i), clsListValueText)
+                strResult = oListValueText.Value2
             End If
         Catch exp As Exception
         End Try
