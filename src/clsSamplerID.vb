@@ -18,8 +18,8 @@ Public Class clsSamplerID
 
 #Region "Constructors"
     Public Sub New(Optional ByVal pstrDefaultValue As String = "")
-        ' Always passes True as the third base argument, where the other fields forward their
-        ' pbUsedForValidation parameter.
+        ' Always passes True as the third base argument; unlike the state, county and site fields
+        ' it has no pbUsedForValidation parameter to forward.
         MyBase.New(FieldDefinitions.SamplerID, pstrDefaultValue, True)
 
         _cmb.Width = 325
