@@ -155,7 +155,7 @@ Public Class clsPOC
 
     'Overrides the generic Value function to return a valid POC
     Public Overrides Function Value() As String
-        Dim lstListValueText As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim intSelectedIndex As Integer = -1
         Dim strPOC As String = ""
         Try
@@ -163,8 +163,8 @@ Public Class clsPOC
             ' If the selected item is not a clsListValueText, TryCast gives Nothing and reading
             ' Value1 throws. The Catch then shows a message box and an empty string is returned.
             If intSelectedIndex <> -1 Then
-                lstListValueText = TryCast(_cmb.Items.Item(intSelectedIndex), clsListValueText)
-                strPOC = lstListValueText.Value1
+                oListValueText = TryCast(_cmb.Items.Item(intSelectedIndex), clsListValueText)
+                strPOC = oListValueText.Value1
             End If
         Catch ex As Exception
             'Can't load POC value exit
