@@ -44,7 +44,6 @@ Public Class clsPQAO
     Public Overrides Function Value() As String
         Dim lngIndex As Integer = -1
         Dim lstrValue As String = ""
-        Dim lstrText As String = ""
 
         Try
             lngIndex = _cmb.SelectedIndex
@@ -78,7 +77,7 @@ Public Class clsPQAO
                     ' While the form is rendering, an empty required field still returns
                     ' enError, but no error message is shown.
                     If (Me.FieldState = FieldStates.Rendering) Then
-                        Me.RequiredMessage = CStr(Me.RequiredMessage)
+                        Me.RequiredMessage = Me.RequiredMessage
                     Else
                         Me.ErrorMessage() = Me.RequiredMessage
                     End If

@@ -41,8 +41,7 @@ Public Class clsReportedUnit
         cmb.DropDownStyle = ComboBoxStyle.DropDownList
         cmb.Name = "cmbUnits"
         cmb.Items.Clear()
-        DirectCast(cmb, UserControl).Text = pstrDefaultValue
-        Dim strError As String = ""
+        cmb.Text = pstrDefaultValue
         ' these are the default values Instantiated when an object of this class is created
         Query.Table = "Units"
 
@@ -114,15 +113,15 @@ Public Class clsReportedUnit
     ''' </summary>
     Public Overrides Function Value() As String
         Dim i As Integer = -1
-        Dim strListValueText As clsListValueText
+        Dim oListValueText As clsListValueText
         Dim strResult As String = ""
         Try
             i = cmb.SelectedIndex()
             If i <> -1 Then
                 ' An item that is not a clsListValueText gives Nothing here; the resulting
                 ' exception is caught and an empty string is returned.
-                strListValueText = TryCast(cmb.Items(i), clsListValueText)
-                strResult = strListValueText.Value2
+                oListValueText = TryCast(cmb.Items(i), clsListValueText)
+                strResult = oListValueText.Value2
             End If
         Catch exp As Exception
         End Try
@@ -144,7 +143,7 @@ Public Class clsReportedUnit
             Else
                 If Required = True Then
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         If FieldValidationStatus = frmTransactionBase.ValidationStates.enError Then
                             ' Reuses the value rejected by the last argument-based validation to

@@ -18,8 +18,8 @@ Public Class clsSamplerID
 
 #Region "Constructors"
     Public Sub New(Optional ByVal pstrDefaultValue As String = "")
-        ' Always passes True as the third base argument, where the other fields forward their
-        ' pbUsedForValidation parameter.
+        ' Always passes True as the third base argument; unlike the state, county and site fields
+        ' it has no pbUsedForValidation parameter to forward.
         MyBase.New(FieldDefinitions.SamplerID, pstrDefaultValue, True)
 
         _cmb.Width = 325
@@ -131,7 +131,7 @@ Public Class clsSamplerID
                     ' While the form is rendering, an empty required field sets no ErrorMessage,
                     ' but the result still stays enError.
                     If FieldState = clsFieldComponent.FieldStates.Rendering Then
-                        RequiredMessage = CStr(RequiredMessage)
+                        RequiredMessage = RequiredMessage
                     Else
                         ErrorMessage = RequiredMessage
                     End If
