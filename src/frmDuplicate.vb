@@ -1,4 +1,3 @@
-Imports QATransactionGeneratorCommon
 Imports System.Windows.Forms
 
 Partial Public Class frmDuplicate
