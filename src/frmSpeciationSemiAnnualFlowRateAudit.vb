@@ -155,15 +155,15 @@ Partial Public Class frmSpeciationSemiAnnualFlowRateAudit
 
         enValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
         Try
-            strActionIndicator = Transaction.TransactionElements(CInt(TransactionElements.ActionIndicator)).Value
-            strStateCodeTribalIndicator = Transaction.TransactionElements(CInt(TransactionElements.StateCode)).Value
-            strCountyCodeTribal = Transaction.TransactionElements(CInt(TransactionElements.CountyCode)).Value
-            strSiteNumber = Transaction.TransactionElements(CInt(TransactionElements.SiteNumber)).Value
-            strSamplerID = Transaction.TransactionElements(CInt(TransactionElements.SamplerID)).Value
-            strChannelNumber = Transaction.TransactionElements(CInt(TransactionElements.ChannelNumber)).Value
-            strReportedUnit = Transaction.TransactionElements(CInt(TransactionElements.ReportedUnit)).Value
-            strSamplerFlowRate = Transaction.TransactionElements(CInt(TransactionElements.SamplerFlowRate)).Value
-            strTransactionAssessmentFlowRate = Transaction.TransactionElements(CInt(TransactionElements.AssessmentFlowRate)).Value
+            strActionIndicator = Transaction.TransactionElements(TransactionElements.ActionIndicator).Value
+            strStateCodeTribalIndicator = Transaction.TransactionElements(TransactionElements.StateCode).Value
+            strCountyCodeTribal = Transaction.TransactionElements(TransactionElements.CountyCode).Value
+            strSiteNumber = Transaction.TransactionElements(TransactionElements.SiteNumber).Value
+            strSamplerID = Transaction.TransactionElements(TransactionElements.SamplerID).Value
+            strChannelNumber = Transaction.TransactionElements(TransactionElements.ChannelNumber).Value
+            strReportedUnit = Transaction.TransactionElements(TransactionElements.ReportedUnit).Value
+            strSamplerFlowRate = Transaction.TransactionElements(TransactionElements.SamplerFlowRate).Value
+            strTransactionAssessmentFlowRate = Transaction.TransactionElements(TransactionElements.AssessmentFlowRate).Value
             ' Args are cleared before each field so values meant for one field's check are not
             ' passed on to the next.
             ovArgs.Clear()
