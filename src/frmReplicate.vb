@@ -184,12 +184,12 @@ Public Class frmReplicate
         enReturnStateActionIndicator = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
 
         ' These positions match the TransactionElements enum and the layout order.
-        strActionIndicaor = Transaction.TransactionElements(1).Value
-        strReplicateValue1 = Transaction.TransactionElements(13).Value
-        strReplicateValue2 = Transaction.TransactionElements(14).Value
-        strReplicateValue3 = Transaction.TransactionElements(15).Value
-        strReplicateValue4 = Transaction.TransactionElements(16).Value
-        strReplicateValue5 = Transaction.TransactionElements(17).Value
+        strActionIndicaor = Transaction.TransactionElements(TransactionElements.ActionIndicator).Value
+        strReplicateValue1 = Transaction.TransactionElements(TransactionElements.ReplicateValue1).Value
+        strReplicateValue2 = Transaction.TransactionElements(TransactionElements.ReplicateValue2).Value
+        strReplicateValue3 = Transaction.TransactionElements(TransactionElements.ReplicateValue3).Value
+        strReplicateValue4 = Transaction.TransactionElements(TransactionElements.ReplicateValue4).Value
+        strReplicateValue5 = Transaction.TransactionElements(TransactionElements.ReplicateValue5).Value
 
         ' The at-least-one-value rule applies only to the insert action "I". Other actions pass
         ' with all five replicate values empty.
