@@ -501,9 +501,6 @@ Public Class frmAnnualPerformanceEvaluation
         Dim strActionIndicator As String = ""
         Dim strParameterCode As String = ""
         Dim strAssessmentDate As String = ""
-        Dim strUnknownUnitCode As String = ""
-        Dim strUnknownUnitDescription As String = ""
-        Dim oValidationArgs As New clsValidationArgs
 
         ' Cleared on every call because the loop below only ever sets the flag to True. Without
         ' this reset, a pair from an earlier run would satisfy the rule for a record that now has

@@ -187,7 +187,6 @@ Public Class frmFlowRateVerificationPMc
         Dim vnValidateState As ValidationStates = ValidationStates.enValid
         Dim _nBaseValidationState As ValidationStates = ValidationStates.enValid
 
-        Dim pstrMethodCode As String = ""
         Dim pstrParameterCode As String = ""
         ' The base check runs first so its message and state are kept; its state is returned only
         ' when the parameter code passes the check below.

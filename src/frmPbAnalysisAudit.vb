@@ -174,7 +174,6 @@ Public Class frmPbAnalysisAudit
         Dim strReportedUnit As String = ""
 
         Dim bAmount1Reported As Boolean = False
-        Dim bAmount2Reported As Boolean = False
 
         _iStatus = MyBase.ValidateTransaction(pstrMessage, Transaction)
 
@@ -205,8 +204,6 @@ Public Class frmPbAnalysisAudit
             '
             ' The assessment mass fields and associated laboratory amounts must both be either entered or ommitted
             '
-            Dim strMessage As String
-            strMessage = ""
 
             ' bAmount1Reported becomes True when either pair has both its value and its mass, so
             ' it stays False only when neither pair is complete.

@@ -172,7 +172,6 @@ Partial Public Class frmSemiAnnualFlowRateAuditForPMc
 
         Dim enRetVal As ValidationStates = ValidationStates.enValid
         Dim enRetOverall As ValidationStates = ValidationStates.enValid
-        Dim strRetVal As String = ""
         Dim strParameterCode As String = ""
 
         enRetOverall = MyBase.ValidateTransaction(pstrMessage, Me.Transaction)

@@ -186,8 +186,6 @@ Public Class frmSpeciationFlowRateVerification
         Dim strReportedUnit As String = ""
         Dim strValue As String = ""
         Dim strAssessmentValue As String = ""
-        Dim blnStart As Boolean = False
-        Dim blnValue As Boolean = False
         Dim oArgs As New clsValidationArgs
 
         'Perform Default Validation

@@ -149,8 +149,6 @@ Partial Public Class frmSpeciationSemiAnnualFlowRateAudit
         Dim strReportedUnit As String = ""
         Dim strSamplerFlowRate As String = ""
         Dim strTransactionAssessmentFlowRate As String = ""
-        Dim bTimeValidated As Boolean = False
-        Dim bMovedEnded As Boolean = False
         Dim ovArgs As New clsValidationArgs
 
         enValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
