@@ -27,9 +27,6 @@ Public Class frm1PointQC
     Private _oMonitorConcentration As New clsBaseLevelMonitorConcentration(clsFieldComponent.FieldDefinitions.MonitorConcentration, -1, "")
     Private _oAssessmentConcentration As New clsBaseLevelAssessmentConcentration(clsFieldComponent.FieldDefinitions.AssessmentConcentration, -1, "")
 
-    Private _lstFieldControls As System.Windows.Forms.Control.ControlCollection
-
-
     ''' <summary>
     ''' Required flags and rules are all set on the fields before any field is added with
     ''' AddFieldControl.

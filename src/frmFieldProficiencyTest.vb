@@ -31,7 +31,6 @@ Public Class frmFieldProficiencyTest
     Private _oReportedUnit As New clsReportedUnit("")
     Private _oMonitorConcentration As New clsBaseLevelMonitorConcentration(clsFieldComponent.FieldDefinitions.MonitorConcentration)
     Private _oAssessmentConcentration As New clsBaseLevelAssessmentConcentration(clsFieldComponent.FieldDefinitions.AssessmentConcentration)
-    Private _lstFieldControls As Control.ControlCollection
 
     Sub New()
         InitializeComponent()

@@ -6,7 +6,6 @@ Partial Public Class frmOzoneSRP
     ''' SetControlOptions. Changing it changes both.
     ''' </summary>
     Public Const cnstAssessmentType As String = "Ozone SRP"
-    Dim _bValidPair As Boolean = False
 
 #Region "Transaction Elements"
     Dim _oTransactionType As New clsTransactionType("QA")

@@ -30,7 +30,6 @@ Public Class frmPbAnalysisAudit
 
 #Region "Transaction 09 control shortcuts"
 
-    Private _lstParameters As New List(Of clsListValueText)
     Private _oTransactionType As New clsTransactionType("QA")
     Private _oActionIndicator As New clsActionIndicator("")
     Private _oAssessmentType As New clsAssessmentType(cnstAssessmentType)
