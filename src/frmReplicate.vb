@@ -170,9 +170,9 @@ Public Class frmReplicate
                                          Optional ByVal pbValidateAll As Boolean = False) As ValidationStates
 
         Dim enReturnState As ValidationStates = ValidationStates.enValid
-        Dim enReturnStateActionIndicator As ValidationStates = ValidationStates.enValid
+        Dim enBaseState As ValidationStates = ValidationStates.enValid
 
-        Dim strActionIndicaor As String = ""
+        Dim strActionIndicator As String = ""
         Dim strReplicateValue1 As String = ""
         Dim strReplicateValue2 As String = ""
         Dim strReplicateValue3 As String = ""
@@ -181,10 +181,10 @@ Public Class frmReplicate
 
         ' Base validation runs first and keeps its own state, so the replicate rule below only
         ' adds to its message and result.
-        enReturnStateActionIndicator = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
+        enBaseState = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
 
         ' These positions match the TransactionElements enum and the layout order.
-        strActionIndicaor = Transaction.TransactionElements(TransactionElements.ActionIndicator).Value
+        strActionIndicator = Transaction.TransactionElements(TransactionElements.ActionIndicator).Value
         strReplicateValue1 = Transaction.TransactionElements(TransactionElements.ReplicateValue1).Value
         strReplicateValue2 = Transaction.TransactionElements(TransactionElements.ReplicateValue2).Value
         strReplicateValue3 = Transaction.TransactionElements(TransactionElements.ReplicateValue3).Value
@@ -193,7 +193,7 @@ Public Class frmReplicate
 
         ' The at-least-one-value rule applies only to the insert action "I". Other actions pass
         ' with all five replicate values empty.
-        If strActionIndicaor = "I" Then
+        If strActionIndicator = "I" Then
             If strReplicateValue1.Length = 0 And strReplicateValue2.Length = 0 And strReplicateValue3.Length = 0 And strReplicateValue4.Length = 0 And strReplicateValue5.Length = 0 Then
 
                 enReturnState = ValidationStates.enError
@@ -206,7 +206,7 @@ Public Class frmReplicate
 
         ' Keeps whichever state compares greater, so ValidationStates must be ordered by severity
         ' for an error from either check to survive.
-        If enReturnStateActionIndicator > enReturnState Then enReturnState = enReturnStateActionIndicator
+        If enBaseState > enReturnState Then enReturnState = enBaseState
 
         Return enReturnState
 
