@@ -184,27 +184,27 @@ Public Class frmFlowRateVerificationPMc
     End Sub
 
     Public Overrides Function ValidateTransaction(ByRef pstrMessage As String, ByVal poTransaction As clsATransaction, Optional ByVal pbValidateAll As Boolean = False) As ValidationStates
-        Dim vnValidateState As ValidationStates = ValidationStates.enValid
-        Dim _nBaseValidationState As ValidationStates = ValidationStates.enValid
+        Dim enValidateState As ValidationStates = ValidationStates.enValid
+        Dim enBaseValidationState As ValidationStates = ValidationStates.enValid
 
-        Dim pstrParameterCode As String = ""
+        Dim strParameterCode As String = ""
         ' The base check runs first so its message and state are kept; its state is returned only
         ' when the parameter code passes the check below.
-        _nBaseValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction)
+        enBaseValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction)
 
         Try
 
-            pstrParameterCode = poTransaction.FindField(clsFieldComponent.FieldDefinitions.ParameterCode).Value
+            strParameterCode = poTransaction.FindField(clsFieldComponent.FieldDefinitions.ParameterCode).Value
 
             ' Any other code, including an empty one, turns the whole transaction into an error
             ' and discards the base validation state.
-            If pstrParameterCode <> "86101" Then
+            If strParameterCode <> "86101" Then
                 _oParameterCode.FieldValidationStatus = ValidationStates.enError
-                _oParameterCode.FieldValidationFieldValueInError = pstrParameterCode
+                _oParameterCode.FieldValidationFieldValueInError = strParameterCode
                 _oParameterCode.ErrorMessage = "Parameter Code Must be [86101]"
-                vnValidateState = ValidationStates.enError
+                enValidateState = ValidationStates.enError
             Else
-                vnValidateState = _nBaseValidationState
+                enValidateState = enBaseValidationState
             End If
 
 
@@ -212,7 +212,7 @@ Public Class frmFlowRateVerificationPMc
 
         End Try
 
-        Return vnValidateState
+        Return enValidateState
     End Function
 
 End Class
