@@ -166,15 +166,15 @@ Public Class frmPbAnalysisAudit
     ''' </summary>
     Public Overrides Function ValidateTransaction(ByRef pstrMessage As String, ByVal poTransaction As clsATransaction,
                                                   Optional ByVal pbValidateAll As Boolean = False) As ValidationStates
-        Dim _iStatus As ValidationStates = ValidationStates.enValid
+        Dim enStatus As ValidationStates = ValidationStates.enValid
 
         Dim strActionIndicator As String = ""
         Dim strParameter As String = ""
         Dim strReportedUnit As String = ""
 
-        Dim bAmount1Reported As Boolean = False
+        Dim bPairReported As Boolean = False
 
-        _iStatus = MyBase.ValidateTransaction(pstrMessage, Transaction)
+        enStatus = MyBase.ValidateTransaction(pstrMessage, Transaction)
 
         Try
             '
@@ -190,13 +190,13 @@ Public Class frmPbAnalysisAudit
             ' An empty code gets the required message; a filled one must be one of the three codes
             ' listed in the parameter query.
             If strParameter.Length = 0 Then
-                _iStatus = ValidationStates.enError
+                enStatus = ValidationStates.enError
                 pstrMessage = pstrMessage + vbCrLf + _oParameterCode.RequiredMessage
             Else
                 If strParameter <> "14129" And
                     strParameter <> "85129" And
                     strParameter <> "12128" Then
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                     pstrMessage &= vbCrLf & "Parameter Code Must be either '12128', '14129' or '85129'"
                 End If
             End If
@@ -204,29 +204,29 @@ Public Class frmPbAnalysisAudit
             ' The assessment mass fields and associated laboratory amounts must both be either entered or ommitted
             '
 
-            ' bAmount1Reported becomes True when either pair has both its value and its mass, so
+            ' bPairReported becomes True when either pair has both its value and its mass, so
             ' it stays False only when neither pair is complete.
             If Transaction.TransactionElements(TransactionElements.LaboratoryResponseValue1).Value.Length > 0 Then
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass1).Value.Length > 0 Then
-                    bAmount1Reported = True
+                    bPairReported = True
                 End If
             End If
 
             If Transaction.TransactionElements(TransactionElements.LaboratoryResponseValue2).Value.Length > 0 Then
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass2).Value.Length > 0 Then
-                    bAmount1Reported = True
+                    bPairReported = True
                 End If
             End If
             ' Example: value 1 entered with mass 1 blank and pair 2 empty gives this message and
             ' also the missing Assessment Mass 1 message below.
-            If bAmount1Reported = False Then
-                _iStatus = ValidationStates.enError
+            If bPairReported = False Then
+                enStatus = ValidationStates.enError
                 pstrMessage &= vbCrLf & "You must enter at least one Laboratory Response Value and it's associated Assessment Mass"
             End If
             ' A half-filled pair is always an error, even when the other pair is complete.
             If Transaction.TransactionElements(TransactionElements.LaboratoryResponseValue1).Value.Length > 0 Then
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass1).Value.Length = 0 Then
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                     pstrMessage &= vbCrLf & "You entered a Laboratory Response Value 1 but did not enter the associated Assessment Mass 1"
                 Else
                     ' OK here
@@ -234,13 +234,13 @@ Public Class frmPbAnalysisAudit
             Else
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass1).Value.Length > 0 Then
                     pstrMessage &= vbCrLf & "You entered an Assessment Mass 1 but did not enter the associated Laboratory Response Value 1"
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                 End If
             End If
 
             If Transaction.TransactionElements(TransactionElements.LaboratoryResponseValue2).Value.Length > 0 Then
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass2).Value.Length = 0 Then
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                     pstrMessage &= vbCrLf & "You entered a Laboratory Response Value 2 but did not enter the associated Assessment Mass 2"
                 Else
                     ' OK here
@@ -248,7 +248,7 @@ Public Class frmPbAnalysisAudit
             Else
                 If Transaction.TransactionElements(TransactionElements.AssessmentMass2).Value.Length > 0 Then
                     pstrMessage &= vbCrLf & "You entered an Assessment Mass 2 but did not enter the associated Laboratory Response Value 2"
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                 End If
             End If
             '
@@ -257,11 +257,11 @@ Public Class frmPbAnalysisAudit
             If strActionIndicator = "I" Or strActionIndicator = "U" Then
                 If strReportedUnit.Length > 0 Then
                     If Not strReportedUnit = "077" Then
-                        _iStatus = ValidationStates.enError
+                        enStatus = ValidationStates.enError
                         pstrMessage = pstrMessage & vbCrLf & "Reported Unit Must Be '077'"
                     End If
                 Else
-                    _iStatus = ValidationStates.enError
+                    enStatus = ValidationStates.enError
                     pstrMessage = pstrMessage + vbCrLf + _oReportedUnit.RequiredMessage
                 End If
             End If
@@ -269,7 +269,7 @@ Public Class frmPbAnalysisAudit
         Catch Ex As Exception
         End Try
 
-        Return _iStatus
+        Return enStatus
     End Function
 
 End Class
