@@ -497,7 +497,7 @@ Public Class frmAnnualPerformanceEvaluation
     Public Overrides Function ValidateTransaction(ByRef pstrMessage As String, ByVal poTransaction As clsATransaction, Optional ByVal pbValidateAll As Boolean = False) As ValidationStates
         Dim enStatusCurrent As ValidationStates = ValidationStates.enValid
         Dim enStatus As ValidationStates = ValidationStates.enValid
-        Dim enStatusBase As ValidationStates = ValidationStates.enValid
+        Dim enPairStatus As ValidationStates = ValidationStates.enValid
         Dim strActionIndicator As String = ""
         Dim strParameterCode As String = ""
         Dim strAssessmentDate As String = ""
@@ -527,89 +527,89 @@ Public Class frmAnnualPerformanceEvaluation
             ' For any other value, the return is the base status alone.
             If strActionIndicator = "I" Then
                 ' Level 1 assigns the flag directly, and later levels only set it to True. After
-                ' all ten calls, it is True if any level had both values. enStatusBase is passed
+                ' all ten calls, it is True if any level had both values. enPairStatus is passed
                 ' ByRef and carries the worst per-pair status from one level to the next.
-                Me._bValidPair = Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel1MonitorConcentration, Me._oLevel1AssessmentConcentration, _
+                Me._bValidPair = Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel1MonitorConcentration, Me._oLevel1AssessmentConcentration, _
                                                             Me.Transaction.TransactionElements(TransactionElements.Level1MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level1AssessmentConcentration).Value, _
                                                             clsFieldComponent.FieldDefinitions.Level1MonitorConcentration, clsFieldComponent.FieldDefinitions.Level1AssessmentConcentration)
 
                 ' After each level, the worst per-pair status so far is merged into the running
                 ' result. It never lowers it.
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel2MonitorConcentration, Me._oLevel2AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel2MonitorConcentration, Me._oLevel2AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level2MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level2AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level2MonitorConcentration, clsFieldComponent.FieldDefinitions.Level2AssessmentConcentration) Then
                     ' Never set back to False inside this loop, so one complete pair anywhere in
                     ' levels 1 to 10 is enough.
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel3MonitorConcentration, Me._oLevel3AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel3MonitorConcentration, Me._oLevel3AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level3MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level3AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level3MonitorConcentration, clsFieldComponent.FieldDefinitions.Level3AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel4MonitorConcentration, Me._oLevel4AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel4MonitorConcentration, Me._oLevel4AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level4MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level4AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level4MonitorConcentration, clsFieldComponent.FieldDefinitions.Level4AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel5MonitorConcentration, Me._oLevel5AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel5MonitorConcentration, Me._oLevel5AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level5MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level5AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level5MonitorConcentration, clsFieldComponent.FieldDefinitions.Level5AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel6MonitorConcentration, Me._oLevel6AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel6MonitorConcentration, Me._oLevel6AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level6MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level6AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level6MonitorConcentration, clsFieldComponent.FieldDefinitions.Level6AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel7MonitorConcentration, Me._oLevel7AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel7MonitorConcentration, Me._oLevel7AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level7MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level7AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level7MonitorConcentration, clsFieldComponent.FieldDefinitions.Level7AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel8MonitorConcentration, Me._oLevel8AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel8MonitorConcentration, Me._oLevel8AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level8MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level8AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level8MonitorConcentration, clsFieldComponent.FieldDefinitions.Level8AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel9MonitorConcentration, Me._oLevel9AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel9MonitorConcentration, Me._oLevel9AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level9MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level9AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level9MonitorConcentration, clsFieldComponent.FieldDefinitions.Level9AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
 
                 '+++ Must have at least one MONITOR/ASSESSMENT concentration pair populated +++
-                If Me._validateConcentrations(enStatusBase, pstrMessage, Me._oLevel10MonitorConcentration, Me._oLevel10AssessmentConcentration, _
+                If Me._validateConcentrations(enPairStatus, pstrMessage, Me._oLevel10MonitorConcentration, Me._oLevel10AssessmentConcentration, _
                                               Me.Transaction.TransactionElements(TransactionElements.Level10MonitorConcentration).Value, Me.Transaction.TransactionElements(TransactionElements.Level10AssessmentConcentration).Value, _
                                               clsFieldComponent.FieldDefinitions.Level10MonitorConcentration, clsFieldComponent.FieldDefinitions.Level10AssessmentConcentration) Then
                     Me._bValidPair = True
                 End If
-                If enStatusBase > enStatus Then enStatus = enStatusBase
+                If enPairStatus > enStatus Then enStatus = enPairStatus
             End If
         Catch ex As Exception
             enStatus = ValidationStates.enError
@@ -721,7 +721,7 @@ Public Class frmAnnualPerformanceEvaluation
     ''' or an error.
     ''' </summary>
     Private Function _validateConcentrations(ByRef penStatus As ValidationStates, ByRef pstrMessage As String, ByRef poMonitorControl As clsBaseLevelMonitorConcentration, ByRef poAssessmentControl As clsBaseLevelAssessmentConcentration, _
-                                             ByVal pstrMontiorConcentration As String, ByVal pstrAssessmentConcentration As String, ByVal plMonitorFieldDefinition As clsFieldComponent.FieldDefinitions, ByVal plAssessmentFieldDefinition As clsFieldComponent.FieldDefinitions) As Boolean
+                                             ByVal pstrMonitorConcentration As String, ByVal pstrAssessmentConcentration As String, ByVal plMonitorFieldDefinition As clsFieldComponent.FieldDefinitions, ByVal plAssessmentFieldDefinition As clsFieldComponent.FieldDefinitions) As Boolean
         Dim bValidPair As Boolean = False
         Dim oValidationArgs As New clsValidationArgs
         Dim strActionIndicator As String = ""
@@ -741,7 +741,7 @@ Public Class frmAnnualPerformanceEvaluation
         End Try
 
         '+++ Both Monitor and Assessment Concentration must be populated +++
-        If pstrMontiorConcentration.Length > 0 And pstrAssessmentConcentration.Length > 0 Then
+        If pstrMonitorConcentration.Length > 0 And pstrAssessmentConcentration.Length > 0 Then
             ' Both controls are set to valid first so that a pair corrected since the last run
             ' loses its earlier flag. Only the assessment control can be moved back to warning or
             ' error below. The monitor control of a complete pair always ends valid.
@@ -762,7 +762,7 @@ Public Class frmAnnualPerformanceEvaluation
                 ' Pass Assessment date to validate against
                 oValidationArgs.Add(clsFieldComponent.FieldDefinitions.AssessmentDate, strAssessmentDate, True)
                 '************************ Site Change ************************ 
-                oValidationArgs.Add(plMonitorFieldDefinition, pstrMontiorConcentration, True)
+                oValidationArgs.Add(plMonitorFieldDefinition, pstrMonitorConcentration, True)
                 oValidationArgs.Add(plAssessmentFieldDefinition, pstrAssessmentConcentration, True)
 
                 ' Only the assessment control is validated here. The monitor value reaches
