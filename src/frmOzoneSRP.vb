@@ -271,25 +271,25 @@ Partial Public Class frmOzoneSRP
         ParameterCode = 6
         ReportedUnit = 13
         TransferStandardValue1 = 14
-        AuthoritiativeStandardValue1 = 15
+        AuthoritativeStandardValue1 = 15
         TransferStandardValue2 = 16
-        AuthoritiativeStandardValue2 = 17
+        AuthoritativeStandardValue2 = 17
         TransferStandardValue3 = 18
-        AuthoritiativeStandardValue3 = 19
+        AuthoritativeStandardValue3 = 19
         TransferStandardValue4 = 20
-        AuthoritiativeStandardValue4 = 21
+        AuthoritativeStandardValue4 = 21
         TransferStandardValue5 = 22
-        AuthoritiativeStandardValue5 = 23
+        AuthoritativeStandardValue5 = 23
         TransferStandardValue6 = 24
-        AuthoritiativeStandardValue6 = 25
+        AuthoritativeStandardValue6 = 25
         TransferStandardValue7 = 26
-        AuthoritiativeStandardValue7 = 27
+        AuthoritativeStandardValue7 = 27
         TransferStandardValue8 = 28
-        AuthoritiativeStandardValue8 = 29
+        AuthoritativeStandardValue8 = 29
         TransferStandardValue9 = 30
-        AuthoritiativeStandardValue9 = 31
+        AuthoritativeStandardValue9 = 31
         TransferStandardValue10 = 32
-        AuthoritiativeStandardValue10 = 33
+        AuthoritativeStandardValue10 = 33
     End Enum
 
     ''' <summary>
@@ -344,25 +344,25 @@ Partial Public Class frmOzoneSRP
             strReportedUnit = Me.Transaction.TransactionElements(TransactionElements.ReportedUnit).Value
             strParameterCode = Me.Transaction.TransactionElements(TransactionElements.ParameterCode).Value
             strTransferStandardV1 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue1).Value
-            strAuthoritativeStandardV1 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue1).Value
+            strAuthoritativeStandardV1 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue1).Value
             strTransferStandardV2 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue2).Value
-            strAuthoritativeStandardV2 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue2).Value
+            strAuthoritativeStandardV2 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue2).Value
             strTransferStandardV3 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue3).Value
-            strAuthoritativeStandardV3 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue3).Value
+            strAuthoritativeStandardV3 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue3).Value
             strTransferStandardV4 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue4).Value
-            strAuthoritativeStandardV4 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue4).Value
+            strAuthoritativeStandardV4 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue4).Value
             strTransferStandardV5 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue5).Value
-            strAuthoritativeStandardV5 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue5).Value
+            strAuthoritativeStandardV5 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue5).Value
             strTransferStandardV6 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue6).Value
-            strAuthoritativeStandardV6 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue6).Value
+            strAuthoritativeStandardV6 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue6).Value
             strTransferStandardV7 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue7).Value
-            strAuthoritativeStandardV7 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue7).Value
+            strAuthoritativeStandardV7 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue7).Value
             strTransferStandardV8 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue8).Value
-            strAuthoritativeStandardV8 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue8).Value
+            strAuthoritativeStandardV8 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue8).Value
             strTransferStandardV9 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue9).Value
-            strAuthoritativeStandardV9 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue9).Value
+            strAuthoritativeStandardV9 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue9).Value
             strTransferStandardV10 = Me.Transaction.TransactionElements(TransactionElements.TransferStandardValue10).Value
-            strAuthoritativeStandardV10 = Me.Transaction.TransactionElements(TransactionElements.AuthoritiativeStandardValue10).Value
+            strAuthoritativeStandardV10 = Me.Transaction.TransactionElements(TransactionElements.AuthoritativeStandardValue10).Value
 
             '*******************************
             '* Transaction specific extra validation
