@@ -50,7 +50,7 @@ Public Class frm1PointQC
         _oMonitorConcentration.Required = False
         _oAssessmentConcentration.Required = False
 
-        ' The four fields checked against the action indicator are exactly the ones marked not
+        ' The four fields checked against the action indicator are the measurement fields marked not
         ' required above.
         _oActionIndicator.AddControlToValidateAgainst(_oMonitorMethod)
         _oActionIndicator.AddControlToValidateAgainst(_oReportedUnit)

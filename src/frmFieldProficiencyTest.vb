@@ -37,8 +37,8 @@ Public Class frmFieldProficiencyTest
     End Sub
 
     ''' <summary>
-    ''' Only transaction type through assessment number are required. Monitor method, reported unit
-    ''' and both concentrations may stay empty.
+    ''' Transaction type through assessment number are required, performing agency aside. Monitor
+    ''' method, reported unit and both concentrations may stay empty.
     ''' </summary>
     Public Overrides Sub SetControlOptions()
         'Do not call base method since control options are set here, not in the base class

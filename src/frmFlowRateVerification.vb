@@ -55,7 +55,6 @@ Public Class frmFlowRateVerification
         _oMonitorFlowRate.Required = False
         _oAssessmentFlowRate.Required = False
 
-        ' Only this screen turns UseProtocolTable off for reported unit.
         _oReportedUnit.UseProtocolTable = False
 
 

@@ -110,7 +110,7 @@ Public Class frmLabProficiencyTest
         Dim loQuery As New clsQuery
         Dim loDataTable As DataTable = Nothing
 
-        ' The base result is the starting state. The checks below only ever lower it to enError
+        ' The base result is the starting state. The checks below only ever set it to enError
         ' and never restore enValid.
         lnValidationState = MyBase.ValidateTransaction(pstrMessage, Transaction, False)
         ' Any exception ends the checks and makes the transaction an error with the exception's

@@ -61,8 +61,8 @@ Partial Public Class frmSemiAnnualFlowRateAudit
 
         _oReportedUnit.UseProtocolTable = False
 
-        ' These are the four fields left optional above. Each is registered against the action
-        ' indicator, so its checks also depend on that control.
+        ' These are the four measurement fields left optional above. Each is registered against the
+        ' action indicator, so its checks also depend on that control.
         _oActionIndicator.AddControlToValidateAgainst(_oMonitorMethod)
         _oActionIndicator.AddControlToValidateAgainst(_oReportedUnit)
         _oActionIndicator.AddControlToValidateAgainst(_oMonitorFlowRate)

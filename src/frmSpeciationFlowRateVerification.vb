@@ -18,7 +18,7 @@ Public Class frmSpeciationFlowRateVerification
     Dim _oChannelNumber As clsChannelNumber = New clsChannelNumber("")
     Dim _oAssessmentDate As clsAssessmentDate = New clsAssessmentDate("")
     ''' <summary>
-    ''' The assessment number starts at "1"; every other field starts empty.
+    ''' The assessment number starts at "1".
     ''' </summary>
     Dim _oAssessmentNumber As clsAssessmentNumber = New clsAssessmentNumber("1")
     Dim _oReportedUnit As clsReportedUnit = New clsReportedUnit("Flow", "", "", 1)
