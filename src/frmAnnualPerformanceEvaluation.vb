@@ -774,11 +774,11 @@ Public Class frmAnnualPerformanceEvaluation
                 ' holds the worst status seen so far in this run.
                 If enStatus > ValidationStates.enValid Then
                     If enStatus = ValidationStates.enWarning Then
-                        ' A result that is not valid and not a warning is reported as an error,
-                        ' and its error message is used.
                         poAssessmentControl.FieldValidationStatus = ValidationStates.enWarning
                         pstrMessage = CStr(pstrMessage + vbCrLf + vbCrLf + poAssessmentControl.WarningMessage)
                     Else
+                        ' A result that is not valid and not a warning is reported as an error,
+                        ' and its error message is used.
                         poAssessmentControl.FieldValidationStatus = ValidationStates.enError
                         pstrMessage = CStr(pstrMessage + vbCrLf + vbCrLf + poAssessmentControl.ErrorMessage)
                     End If
