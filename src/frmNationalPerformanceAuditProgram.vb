@@ -36,7 +36,7 @@ Public Class frmNationalPerformanceAuditProgram
     ''' <summary>
     ''' Starts as "1" and is marked required in SetControlOptions.
     ''' </summary>
-    Private _oAssessmentNumber As New clsAssessmentNumber("1")                                                                       'Descriptor identifying the individual assessment performed during a visit.Not on form.
+    Private _oAssessmentNumber As New clsAssessmentNumber("1")                                                                       'Descriptor identifying the individual assessment performed during a visit. Control for AssessmentNumber
     Private _oNPAPType As New clsNPAPType("")                                                                                        'Identifies the Type audit performed. Control for NPAPTyp
     Private _oMonitorMethod As New clsBaseMonitorMethodCode(clsFieldComponent.FieldDefinitions.MonitorMethodCode, "", "", "", "")    'Identifier for the monitoring method used to make measurements at the site.Control for MonitorMethod
     Private _oAssessmentMethodCode As New clsAssessmentMethodCode("")                                                                'List of analytical methods and sampling procedures used during a qualityaudit. Control for AuditMethodCode
