@@ -27,9 +27,6 @@ Public Class frm1PointQC
     Private _oMonitorConcentration As New clsBaseLevelMonitorConcentration(clsFieldComponent.FieldDefinitions.MonitorConcentration, -1, "")
     Private _oAssessmentConcentration As New clsBaseLevelAssessmentConcentration(clsFieldComponent.FieldDefinitions.AssessmentConcentration, -1, "")
 
-    Private _lstFieldControls As System.Windows.Forms.Control.ControlCollection
-
-
     ''' <summary>
     ''' Required flags and rules are all set on the fields before any field is added with
     ''' AddFieldControl.
@@ -53,7 +50,7 @@ Public Class frm1PointQC
         _oMonitorConcentration.Required = False
         _oAssessmentConcentration.Required = False
 
-        ' The four fields checked against the action indicator are exactly the ones marked not
+        ' The four fields checked against the action indicator are the measurement fields marked not
         ' required above.
         _oActionIndicator.AddControlToValidateAgainst(_oMonitorMethod)
         _oActionIndicator.AddControlToValidateAgainst(_oReportedUnit)

@@ -31,15 +31,14 @@ Public Class frmFieldProficiencyTest
     Private _oReportedUnit As New clsReportedUnit("")
     Private _oMonitorConcentration As New clsBaseLevelMonitorConcentration(clsFieldComponent.FieldDefinitions.MonitorConcentration)
     Private _oAssessmentConcentration As New clsBaseLevelAssessmentConcentration(clsFieldComponent.FieldDefinitions.AssessmentConcentration)
-    Private _lstFieldControls As Control.ControlCollection
 
     Sub New()
         InitializeComponent()
     End Sub
 
     ''' <summary>
-    ''' Only transaction type through assessment number are required. Monitor method, reported unit
-    ''' and both concentrations may stay empty.
+    ''' Transaction type through assessment number are required, performing agency aside. Monitor
+    ''' method, reported unit and both concentrations may stay empty.
     ''' </summary>
     Public Overrides Sub SetControlOptions()
         'Do not call base method since control options are set here, not in the base class
