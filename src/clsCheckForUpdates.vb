@@ -32,7 +32,7 @@ Public Class clsCheckForUpdates
     Private _bUpdatesDownloaded As Boolean = False
     ''' <summary>
     ''' Starts as an empty list so the constructor can append to it. UpdateList can replace it, even
-    ''' with Nothing, which CheckForUpdates1 reports as UpdateListNotProvided.
+    ''' with Nothing, which DownloadAndCheckForUpdates reports as UpdateListNotProvided.
     ''' </summary>
     Private _lstUpdateFiles As List(Of clsAReferenceTable) = New List(Of clsAReferenceTable)
     Private _enUpdateState As UpdateStates
@@ -50,7 +50,7 @@ Public Class clsCheckForUpdates
     ''' This function initializes the class
     ''' </remarks>
     Public Sub New()
-        ' Builds the table list. Its order is the order CheckForUpdates1 downloads the tables and
+        ' Builds the table list. Its order is the order DownloadAndCheckForUpdates downloads the tables and
         ' advances the progress bar.
         frmMain.Log.LogInfo = "clsCheckForUpdates.New().Begin"
 
@@ -181,7 +181,7 @@ Public Class clsCheckForUpdates
         End Get
 
         Set(value As List(Of clsAReferenceTable))
-            ' Accepts Nothing. CheckForUpdates1 then returns UpdateListNotProvided without
+            ' Accepts Nothing. DownloadAndCheckForUpdates then returns UpdateListNotProvided without
             ' downloading anything.
             _lstUpdateFiles = value
 
@@ -355,7 +355,7 @@ Public Class clsCheckForUpdates
                                         ' Found the Reference Table applicable for this file
                                         ' Set this file's "last updated" value to the date from the "Update Files" data
                                         oRefTable2.LastUpdated = dtParsedLastUpdated
-                                        ' CheckForUpdates1 passes this value to CheckSumIsValid
+                                        ' DownloadAndCheckForUpdates passes this value to CheckSumIsValid
                                         ' with the downloaded file's line count. It relies on this
                                         ' run having filled it in first.
                                         oRefTable2.CheckSum = lCheckSum
@@ -479,7 +479,7 @@ Public Class clsCheckForUpdates
     ''' </item>
     ''' </list>
     ''' </remarks>
-    Public Function CheckForUpdates1(Optional ByRef pbProgress As ProgressBar = Nothing) As UpdateStates
+    Public Function DownloadAndCheckForUpdates(Optional ByRef pbProgress As ProgressBar = Nothing) As UpdateStates
         ' call update for qat software
 
         _enUpdateState = UpdateStates.NOTDEFINED '##################################################################################
@@ -740,7 +740,7 @@ Public Class clsCheckForUpdates
         For Each oRefTable As clsAReferenceTable In _lstUpdateFiles
             If oRefTable.UpdateAvailable Then
                 Try
-                    ' Counted again, since CheckForUpdates1 leaves the index check's flag set on a
+                    ' Counted again, since DownloadAndCheckForUpdates leaves the index check's flag set on a
                     ' file whose line count disagrees.
                     Dim astrLines() As String = File.ReadAllLines(oRefTable.DownloadName)
                     If Not oRefTable.CheckSumIsValid(CULng(astrLines.Length)) Then

@@ -485,7 +485,7 @@ Public Class frmMain
         pbUpdates.Visible = True
         oUpdates.CheckForUpdates(pbUpdates)
         Dim bSiteReached As Boolean = File.Exists("qat_update.txt")
-        oUpdates.CheckForUpdates1(pbUpdates)
+        oUpdates.DownloadAndCheckForUpdates(pbUpdates)
         lstUpdated = oUpdates.UpdateFiles()
         pbUpdates.Visible = False
         Me.Cursor = Cursors.Default
