@@ -345,27 +345,27 @@ Public Class clsCheckForUpdates
                                 End Try
 
                                 If bRetVal Then
-                                    Dim oRefTable2 As clsAReferenceTable = Nothing
+                                    Dim oRefTable As clsAReferenceTable = Nothing
 
                                     ' Returns Nothing for an unknown file name. That row is then
                                     ' skipped.
-                                    oRefTable2 = _findRefTable(strTable)
+                                    oRefTable = _findRefTable(strTable)
 
-                                    If Not IsNothing(oRefTable2) Then
+                                    If Not IsNothing(oRefTable) Then
                                         ' Found the Reference Table applicable for this file
                                         ' Set this file's "last updated" value to the date from the "Update Files" data
-                                        oRefTable2.LastUpdated = dtParsedLastUpdated
+                                        oRefTable.LastUpdated = dtParsedLastUpdated
                                         ' DownloadAndCheckForUpdates passes this value to CheckSumIsValid
                                         ' with the downloaded file's line count. It relies on this
                                         ' run having filled it in first.
-                                        oRefTable2.CheckSum = lCheckSum
+                                        oRefTable.CheckSum = lCheckSum
 
                                         Try
                                             ' Get the LastUpdated record from the "LastUpdated" table.
-                                            oQuery.Table = oRefTable2.TableName
+                                            oQuery.Table = oRefTable.TableName
                                             ' Single quotes in the table name are doubled so the
                                             ' SQL literal stays closed.
-                                            oQuery.SQLQuery = "Select LastUpdate From LastUpdated Where ReferenceTable = '" & Replace(oRefTable2.TableName, "'", "''") & "'"
+                                            oQuery.SQLQuery = "Select LastUpdate From LastUpdated Where ReferenceTable = '" & Replace(oRefTable.TableName, "'", "''") & "'"
                                             dt = oQuery.Execute()
 
                                             ' With no result, 1999/01/01 is used, so any later
@@ -401,11 +401,11 @@ Public Class clsCheckForUpdates
 
                                                 ' The comparison is strict. When the index date
                                                 ' equals the stored date, no update is flagged.
-                                                If oRefTable2.LastUpdated > dtLastUpdate Then
+                                                If oRefTable.LastUpdated > dtLastUpdate Then
                                                     ' yes we have an updated reference file. 
                                                     frmMain.bPopulateUpdateList = True
 
-                                                    oRefTable2.UpdateAvailable = True
+                                                    oRefTable.UpdateAvailable = True
                                                     _enUpdateState = UpdateStates.Available
                                                     frmMain.Log.LogInfo = "clsCheckForUpdates.CheckForUpdates.oRefTable.NeedsUpdating = True"
                                                     frmMain.Log.LogInfo = "clsCheckForUpdates.CheckForUpdates.enUpdateState = UpdateStates.Available"
@@ -413,7 +413,7 @@ Public Class clsCheckForUpdates
                                                     ' can also run at this point.
                                                     Application.DoEvents()
                                                 Else
-                                                    oRefTable2.UpdateAvailable = False
+                                                    oRefTable.UpdateAvailable = False
                                                 End If
                                             Catch Ex As Exception
                                                 frmMain.Log.LogError = "clsCheckForUpdates.CheckForUpdates.dtLastUpdate = strLastUpdate.Exception: " & Ex.Message
@@ -422,7 +422,7 @@ Public Class clsCheckForUpdates
                                             frmMain.Log.LogError = "clsCheckForUpdates.CheckForUpdates.Exception.Read download file: " & Ex.Message
                                             ' If the database lookup fails, the table is marked as
                                             ' having no update rather than stopping the loop.
-                                            oRefTable2.UpdateAvailable = False
+                                            oRefTable.UpdateAvailable = False
                                         End Try
                                     End If
                                 End If
