@@ -152,24 +152,24 @@ Public Class clsVersion
         frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion.Minor" & poVersion.Minor.ToString
         frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion.Build" & poVersion.Build.ToString
         frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion.ToString()" & poVersion.ToString
-        Dim functionReturnValue As VersionComparisons = VersionComparisons.Undefined
+        Dim enComparison As VersionComparisons = VersionComparisons.Undefined
         Try
             If poVersion.Version = Version Then
                 frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion = self [" & poVersion.ToString & "] = [" & ToString() & "]"
-                functionReturnValue = VersionComparisons.EqualTo
+                enComparison = VersionComparisons.EqualTo
             ElseIf poVersion.Version > Version Then
                 frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion > self [" & poVersion.ToString & "] > [" & ToString() & "]"
-                functionReturnValue = VersionComparisons.GreaterThan
+                enComparison = VersionComparisons.GreaterThan
             ElseIf poVersion.Version < Version Then
                 frmMain.Log.LogDebug = "clsVersion.CompareVersion->poVersion < self [" & poVersion.ToString & "] < [" & ToString() & "]"
 
-                functionReturnValue = VersionComparisons.LessThan
+                enComparison = VersionComparisons.LessThan
             End If
         Catch ex As Exception
             frmMain.Log.LogDebug = "clsVersion.CompareVersion(ByVal poVersion as clsVersion) ex.Message [" & ex.Message & "]"
         End Try
         frmMain.Log.LogDebug = "clsVersion.CompareVersion(ByVal poVersion as clsVersion)[END]"
-        Return functionReturnValue
+        Return enComparison
     End Function
     Public Property ForceUpdateForAllReferenceTables As Boolean
         Get
