@@ -70,13 +70,13 @@ Public Class clsWebFile
             oResp.Close()
             Throw
         End Try
-        Dim obytesRead As Integer = 0
+        Dim nBytesRead As Integer = 0
         Do
             Try
-                obytesRead = oStrm.Read(buff, 0, buff.Length)
-                If obytesRead = 0 Then Exit Do
-                oFS.Write(buff, 0, obytesRead)
-                lFileSize += obytesRead
+                nBytesRead = oStrm.Read(buff, 0, buff.Length)
+                If nBytesRead = 0 Then Exit Do
+                oFS.Write(buff, 0, nBytesRead)
+                lFileSize += nBytesRead
                 ' The handler receives the running byte total, boxed as a ULong, in the sender
                 ' argument, once per block read.
                 If Not _oDownloadingFile Is Nothing Then _oDownloadingFile.Invoke(lFileSize, oArgs)
