@@ -36,9 +36,6 @@ Public Class clsWebFile
         Dim oArgs As New System.EventArgs
 
         _strErrorMessage = ""
-        Try
-        Catch
-        End Try
 
         Dim strRequestUrl As String = _strURL
         If TestMode Then strRequestUrl &= "test/"
