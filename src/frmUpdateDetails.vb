@@ -1,13 +1,13 @@
 Public Class frmUpdateDetails
 
     Private Sub frmUpdateDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim vUDFW As String = ""
+        Dim strUpdateDetailsFile As String = ""
 
         ' Path joins the application folder with the update-details file name held by
         ' frmMain.oVersion.
-        vUDFW = My.Application.Info.DirectoryPath & "/" & frmMain.oVersion.UpdateDetailsHTMLFile
+        strUpdateDetailsFile = My.Application.Info.DirectoryPath & "/" & frmMain.oVersion.UpdateDetailsHTMLFile
 
-        wbDetails.Navigate(vUDFW)
+        wbDetails.Navigate(strUpdateDetailsFile)
     End Sub
 
     Private Sub btnHelp_Click(sender As System.Object, e As System.EventArgs) Handles btnHelp.Click
