@@ -71,7 +71,7 @@ Public Class frmNewTransaction
 
     End Sub
 
-    Private Sub btnPerformanceEvaluationProgram_Click_1(sender As Object, e As EventArgs) Handles btnPerformanceEvaluationProgram.Click
+    Private Sub btnPerformanceEvaluationProgram_Click(sender As Object, e As EventArgs) Handles btnPerformanceEvaluationProgram.Click
         _oForm = New frmPerformanceEvaluationProgram
         DialogResult = DialogResult.OK
         Close()
@@ -138,11 +138,7 @@ Public Class frmNewTransaction
 
     End Sub
 
-    ''' <summary>
-    ''' The Handles clause ties this handler to the speciation semi-annual audit button, whatever
-    ''' its name says.
-    ''' </summary>
-    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles btnSpeciationSemiAnnualFlowRateAudit.Click
+    Private Sub btnSpeciationSemiAnnualFlowRateAudit_Click(sender As Object, e As EventArgs) Handles btnSpeciationSemiAnnualFlowRateAudit.Click
         _oForm = New frmSpeciationSemiAnnualFlowRateAudit()
         DialogResult = DialogResult.OK
         Close()
