@@ -66,7 +66,7 @@ Public Class frmManageSavedTransactions
         '
         'Tell the Data Grid Where to get it's data
         '
-        dgSavedTransactions.DataSource = ds 'Needed to change this to ds; it was dt.  Tables need to match.
+        dgSavedTransactions.DataSource = ds
         ' This must match the table name given to objQuery.Table, or the grid binds to nothing.
         dgSavedTransactions.DataMember = strTableName
 
