@@ -210,19 +210,19 @@ Public Class clsQuery
                 plist.Clear()
                 For Each dr As DataRow In dt.Rows
                     Dim strValue As String = ""
-                    Dim alTemp As New clsSavedTransactions
+                    Dim oSavedTransaction As New clsSavedTransactions
                     ' The loop count comes from Columns, not from the result, so the query must
                     ' return at least that many columns. While Key is empty the value goes to Key,
                     ' and every later column overwrites Description. With columns {id, name,
                     ' note}, Key becomes id and Description becomes note.
                     For iColumnCount As Integer = 0 To Me.Columns.GetLength(0) - 1
-                        If Len(alTemp.Key) = 0 Then
-                            alTemp.Key = dr(iColumnCount)
+                        If Len(oSavedTransaction.Key) = 0 Then
+                            oSavedTransaction.Key = dr(iColumnCount)
                         Else
-                            alTemp.Description = dr(iColumnCount)
+                            oSavedTransaction.Description = dr(iColumnCount)
                         End If
                     Next
-                    plist.Add(alTemp)
+                    plist.Add(oSavedTransaction)
                 Next
             End If
         Catch ex As Exception
