@@ -93,33 +93,33 @@ Public Class clsQuery
     ''' </summary>
     Public Function Delete(ByVal pstrDeleteQuery As String, ByVal paParameter As clsQueryParameters) As Integer
         frmMain.Log.LogInfo = "clsQuery.Delete(ByVal pstrDeleteQuery As String, ByVal paParameter As clsQueryParameters) [BEGIN]"
-        Dim piRecordsDeleted As Integer = 0
-        Dim plstTemp As New List(Of clsQueryParameters)
-        plstTemp.Add(paParameter)
-        piRecordsDeleted = Me.Delete(pstrDeleteQuery, plstTemp)
-        frmMain.Log.LogInfo = "clsQuery.Delete(ByVal pstrDeleteQuery As String, ByVal paParameter As clsQueryParameters)->Records Deleted [" & piRecordsDeleted.ToString & "]"
+        Dim iRecordsDeleted As Integer = 0
+        Dim lstParameters As New List(Of clsQueryParameters)
+        lstParameters.Add(paParameter)
+        iRecordsDeleted = Me.Delete(pstrDeleteQuery, lstParameters)
+        frmMain.Log.LogInfo = "clsQuery.Delete(ByVal pstrDeleteQuery As String, ByVal paParameter As clsQueryParameters)->Records Deleted [" & iRecordsDeleted.ToString & "]"
         frmMain.Log.LogInfo = "clsQuery.Delete(ByVal pstrDeleteQuery As String, ByVal paParameter As clsQueryParameters) [END]"
-        Return piRecordsDeleted
+        Return iRecordsDeleted
     End Function
 
 
     Public Function Delete(ByVal poTable As clsAReferenceTable) As Integer
         Dim strSQLDelete As String = ""
-        Dim piRecordsDeleted As Integer = 0
+        Dim iRecordsDeleted As Integer = 0
         frmMain.Log.LogInfo = "clsQuery.Delete(ByVal poTable As clsAReferenceTable) [BEGIN]"
         frmMain.Log.LogInfo = "clsQuery.Delete(ByVal poTable As clsAReferenceTable) Table [" & poTable.TableName & "]"
         Try
             ' The table's own delete statement is run with no parameters. Errors are logged and
             ' shown, and 0 is returned.
             strSQLDelete = poTable.DeleteStatement
-            piRecordsDeleted = Me.Delete(strSQLDelete)
-            frmMain.Log.LogInfo = "clsQuery.Delete(ByVal poTable As clsAReferenceTable)->Records Deleted [" & piRecordsDeleted.ToString & "]"
+            iRecordsDeleted = Me.Delete(strSQLDelete)
+            frmMain.Log.LogInfo = "clsQuery.Delete(ByVal poTable As clsAReferenceTable)->Records Deleted [" & iRecordsDeleted.ToString & "]"
         Catch ex As Exception
             frmMain.Log.LogError = "clsQuery.Delete(ByVal poTable As clsAReferenceTable).Exeption ex.Message [" & ex.Message & "]"
             MsgBox(ex.Message, vbCritical, "Error")
         End Try
         frmMain.Log.LogInfo = "clsQuery.Delete(ByVal poTable As clsAReferenceTable) [END]"
-        Return piRecordsDeleted
+        Return iRecordsDeleted
     End Function
 
     ''' <summary>
