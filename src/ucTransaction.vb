@@ -144,7 +144,7 @@ Public Class ucTransaction
         Try
             _oForm.DialogMode = FieldActions.Edit
             Me.Cursor = Cursors.WaitCursor
-            Dim dr As FieldActions = _oForm.ShowDialog
+            Dim dr As DialogResult = _oForm.ShowDialog
 
 
             Me.Cursor = Cursors.Default
@@ -154,7 +154,7 @@ Public Class ucTransaction
             If _oForm.DialogMode = FieldActions.SaveAsNew Then
                 If _oSaveAsSub IsNot Nothing Then Call _oSaveAsSub.Invoke(_oForm.SaveAsTransaction, e)
             Else
-                If Not dr = FieldActions.Add Then
+                If Not dr = DialogResult.Cancel Then
 
                     If _oTransactionChangedSub IsNot Nothing Then Call _oTransactionChangedSub.Invoke(_oForm, e)
                 End If
