@@ -216,12 +216,8 @@ Public Class clsSystemSettings
     ''' <param name="pstrDate"></param>
     ''' <returns></returns>
     Public Function FormatDateFromString(pstrDate As String) As String
-        Dim strDate As String = ""
-
         ' The empty second argument goes to clsDate.AsString along with the raw input.
-        strDate = clsDate.AsString(pstrDate, "")
-
-        Return strDate
+        Return clsDate.AsString(pstrDate, "")
 
     End Function
 End Class
