@@ -136,14 +136,14 @@ Public Class clsATransaction
     ''' <param name="pMappedTransactionType"></param>
     ''' <param name="pMapAction"></param>
     ''' <remarks></remarks>
-    Public Sub AddMapping(ByVal pTransactionType As clsFieldComponent.FieldDefinitions, ByVal pMappedTransactionType As clsFieldComponent.FieldDefinitions, ByVal pMapAction As clsATransactionMap.MapActions, ByVal pstrDefaultValue As String, Optional ByVal pReplaceValue As clsATransactionMap.MapActions = clsATransactionMap.MapActions.KeepValue)
+    Public Sub AddMapping(ByVal pTransactionType As clsFieldComponent.FieldDefinitions, ByVal pMappedTransactionType As clsFieldComponent.FieldDefinitions, ByVal pMapAction As clsATransactionMap.MapActions, ByVal pstrReplaceValue As String, Optional ByVal pReplaceValueAction As clsATransactionMap.MapActions = clsATransactionMap.MapActions.KeepValue)
         ' New already creates this list, so this only matters if it is Nothing.
         If _lstMapTransactionLayout Is Nothing Then
             _lstMapTransactionLayout = New List(Of clsATransactionMap)
         End If
 
 
-        Dim oNewClsATransactionMap As New clsATransactionMap(pTransactionType, pMappedTransactionType, pMapAction, pstrDefaultValue, pReplaceValue)
+        Dim oNewClsATransactionMap As New clsATransactionMap(pTransactionType, pMappedTransactionType, pMapAction, pstrReplaceValue, pReplaceValueAction)
         _lstMapTransactionLayout.Add(oNewClsATransactionMap)
     End Sub
 
