@@ -10,7 +10,7 @@ Public Class clsIssues
     ''' </summary>
     Private _nIssueID As Integer = -1
     ''' <summary>
-    ''' Issue ID used match for the issue in an XMML file (QA Review file)
+    ''' Issue ID used match for the issue in an XML file (QA Review file)
     ''' </summary>
     Public Property IssueID() As Integer
         Get
