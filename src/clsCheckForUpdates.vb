@@ -32,7 +32,7 @@ Public Class clsCheckForUpdates
     Private _bUpdatesDownloaded As Boolean = False
     ''' <summary>
     ''' Starts as an empty list so the constructor can append to it. UpdateList can replace it, even
-    ''' with Nothing, which CheckForUpdates1 reports as UpdateListNotProvided.
+    ''' with Nothing, which DownloadAndCheckForUpdates reports as UpdateListNotProvided.
     ''' </summary>
     Private _lstUpdateFiles As List(Of clsAReferenceTable) = New List(Of clsAReferenceTable)
     Private _enUpdateState As UpdateStates
@@ -50,7 +50,7 @@ Public Class clsCheckForUpdates
     ''' This function initializes the class
     ''' </remarks>
     Public Sub New()
-        ' Builds the table list. Its order is the order CheckForUpdates1 downloads the tables and
+        ' Builds the table list. Its order is the order DownloadAndCheckForUpdates downloads the tables and
         ' advances the progress bar.
         frmMain.Log.LogInfo = "clsCheckForUpdates.New().Begin"
 
@@ -181,7 +181,7 @@ Public Class clsCheckForUpdates
         End Get
 
         Set(value As List(Of clsAReferenceTable))
-            ' Accepts Nothing. CheckForUpdates1 then returns UpdateListNotProvided without
+            ' Accepts Nothing. DownloadAndCheckForUpdates then returns UpdateListNotProvided without
             ' downloading anything.
             _lstUpdateFiles = value
 
@@ -345,27 +345,27 @@ Public Class clsCheckForUpdates
                                 End Try
 
                                 If bRetVal Then
-                                    Dim oRefTable2 As clsAReferenceTable = Nothing
+                                    Dim oRefTable As clsAReferenceTable = Nothing
 
                                     ' Returns Nothing for an unknown file name. That row is then
                                     ' skipped.
-                                    oRefTable2 = _findRefTable(strTable)
+                                    oRefTable = _findRefTable(strTable)
 
-                                    If Not IsNothing(oRefTable2) Then
+                                    If Not IsNothing(oRefTable) Then
                                         ' Found the Reference Table applicable for this file
                                         ' Set this file's "last updated" value to the date from the "Update Files" data
-                                        oRefTable2.LastUpdated = dtParsedLastUpdated
-                                        ' CheckForUpdates1 passes this value to CheckSumIsValid
+                                        oRefTable.LastUpdated = dtParsedLastUpdated
+                                        ' DownloadAndCheckForUpdates passes this value to CheckSumIsValid
                                         ' with the downloaded file's line count. It relies on this
                                         ' run having filled it in first.
-                                        oRefTable2.CheckSum = lCheckSum
+                                        oRefTable.CheckSum = lCheckSum
 
                                         Try
                                             ' Get the LastUpdated record from the "LastUpdated" table.
-                                            oQuery.Table = oRefTable2.TableName
+                                            oQuery.Table = oRefTable.TableName
                                             ' Single quotes in the table name are doubled so the
                                             ' SQL literal stays closed.
-                                            oQuery.SQLQuery = "Select LastUpdate From LastUpdated Where ReferenceTable = '" & Replace(oRefTable2.TableName, "'", "''") & "'"
+                                            oQuery.SQLQuery = "Select LastUpdate From LastUpdated Where ReferenceTable = '" & Replace(oRefTable.TableName, "'", "''") & "'"
                                             dt = oQuery.Execute()
 
                                             ' With no result, 1999/01/01 is used, so any later
@@ -401,11 +401,11 @@ Public Class clsCheckForUpdates
 
                                                 ' The comparison is strict. When the index date
                                                 ' equals the stored date, no update is flagged.
-                                                If oRefTable2.LastUpdated > dtLastUpdate Then
+                                                If oRefTable.LastUpdated > dtLastUpdate Then
                                                     ' yes we have an updated reference file. 
                                                     frmMain.bPopulateUpdateList = True
 
-                                                    oRefTable2.UpdateAvailable = True
+                                                    oRefTable.UpdateAvailable = True
                                                     _enUpdateState = UpdateStates.Available
                                                     frmMain.Log.LogInfo = "clsCheckForUpdates.CheckForUpdates.oRefTable.NeedsUpdating = True"
                                                     frmMain.Log.LogInfo = "clsCheckForUpdates.CheckForUpdates.enUpdateState = UpdateStates.Available"
@@ -413,7 +413,7 @@ Public Class clsCheckForUpdates
                                                     ' can also run at this point.
                                                     Application.DoEvents()
                                                 Else
-                                                    oRefTable2.UpdateAvailable = False
+                                                    oRefTable.UpdateAvailable = False
                                                 End If
                                             Catch Ex As Exception
                                                 frmMain.Log.LogError = "clsCheckForUpdates.CheckForUpdates.dtLastUpdate = strLastUpdate.Exception: " & Ex.Message
@@ -422,7 +422,7 @@ Public Class clsCheckForUpdates
                                             frmMain.Log.LogError = "clsCheckForUpdates.CheckForUpdates.Exception.Read download file: " & Ex.Message
                                             ' If the database lookup fails, the table is marked as
                                             ' having no update rather than stopping the loop.
-                                            oRefTable2.UpdateAvailable = False
+                                            oRefTable.UpdateAvailable = False
                                         End Try
                                     End If
                                 End If
@@ -479,7 +479,7 @@ Public Class clsCheckForUpdates
     ''' </item>
     ''' </list>
     ''' </remarks>
-    Public Function CheckForUpdates1(Optional ByRef pbProgress As ProgressBar = Nothing) As UpdateStates
+    Public Function DownloadAndCheckForUpdates(Optional ByRef pbProgress As ProgressBar = Nothing) As UpdateStates
         ' call update for qat software
 
         _enUpdateState = UpdateStates.NOTDEFINED '##################################################################################
@@ -740,7 +740,7 @@ Public Class clsCheckForUpdates
         For Each oRefTable As clsAReferenceTable In _lstUpdateFiles
             If oRefTable.UpdateAvailable Then
                 Try
-                    ' Counted again, since CheckForUpdates1 leaves the index check's flag set on a
+                    ' Counted again, since DownloadAndCheckForUpdates leaves the index check's flag set on a
                     ' file whose line count disagrees.
                     Dim astrLines() As String = File.ReadAllLines(oRefTable.DownloadName)
                     If Not oRefTable.CheckSumIsValid(CULng(astrLines.Length)) Then
