@@ -80,11 +80,11 @@ Public Class clsBaseAuthoritativeStandardValue
         Else
 
             If poValidationArgs.ValidationArgElements.Count = 1 Then
-                Dim strCheckValue As String = ""
+                Dim strValue As String = ""
 
                 Try
-                    strCheckValue = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- The value of this field
-                    If strCheckValue.Length > 0 Then
+                    strValue = poValidationArgs.ValidationArgElements.Item(0).ToString  '-- The value of this field
+                    If strValue.Length > 0 Then
                         enResults = frmTransactionBase.ValidationStates.enValid
 
                     Else

@@ -107,11 +107,11 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
     ''' against the reference tables. The result is enError unless a branch proves it valid.
     ''' </summary>
     Public Overrides Function Validate(Optional poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
-        Dim lenResult As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
+        Dim enValidationStatus As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
 
         If poValidationArgs Is Nothing Then
             If _cmb.SelectedIndex > -1 Then
-                lenResult = frmTransactionBase.ValidationStates.enValid
+                enValidationStatus = frmTransactionBase.ValidationStates.enValid
                 Me.ValidMessage = _lbl.Text & " is Valid"
                 Me.FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
             Else
@@ -127,7 +127,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                             Me.ErrorMessage = RequiredMessage
                         End If
                     Else
-                        lenResult = frmTransactionBase.ValidationStates.enValid
+                        enValidationStatus = frmTransactionBase.ValidationStates.enValid
                     End If
                 End If
             End If
@@ -151,7 +151,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                     ' An empty code runs no query, so ldt stays Nothing and the required message
                     ' is shown.
                     If ldt IsNot Nothing Then
-                        lenResult = frmTransactionBase.ValidationStates.enValid
+                        enValidationStatus = frmTransactionBase.ValidationStates.enValid
                     Else
                         If lstrCounty.Length = 0 Then
                             Me.ErrorMessage = RequiredMessage
@@ -174,7 +174,7 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                             ldt = Query.Execute
                         End If
                         If ldt IsNot Nothing Then
-                            lenResult = frmTransactionBase.ValidationStates.enValid
+                            enValidationStatus = frmTransactionBase.ValidationStates.enValid
                         Else
                             If lstrCounty.Length = 0 Then
                                 Me.ErrorMessage = RequiredMessage
@@ -191,6 +191,6 @@ Public Class clsCountyCodeTribalCode : Inherits clsFieldComponent
                 Me.ErrorMessage = "*** The following unexpected error occurred [" & ex.Message & "].  Please contact the AQS Help Desk at: helpdesk@callcenter.example"
             End Try
         End If
-        Return lenResult
+        Return enValidationStatus
     End Function
 End Class

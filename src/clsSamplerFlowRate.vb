@@ -49,11 +49,11 @@ Public Class clsSamplerFlowRate
     ''' enValid if validation is successful; otherwise enError
     ''' </returns>
     Public Overrides Function Validate(Optional poValidationArgs As clsValidationArgs = Nothing) As frmTransactionBase.ValidationStates
-        Dim enResult As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
+        Dim enValidationStatus As frmTransactionBase.ValidationStates = frmTransactionBase.ValidationStates.enError
 
         If poValidationArgs Is Nothing Then
             If _txb.IsEmpty = False Then
-                enResult = frmTransactionBase.ValidationStates.enValid
+                enValidationStatus = frmTransactionBase.ValidationStates.enValid
                 ValidMessage = "Sampler Flow Rate is Valid"
                 FieldValidationStatus = frmTransactionBase.ValidationStates.enValid
             Else
@@ -64,7 +64,7 @@ Public Class clsSamplerFlowRate
                         ErrorMessage = RequiredMessage
                     End If
                 Else
-                    enResult = frmTransactionBase.ValidationStates.enValid
+                    enValidationStatus = frmTransactionBase.ValidationStates.enValid
                 End If
             End If
         Else
@@ -80,14 +80,14 @@ Public Class clsSamplerFlowRate
                     ' other indicator, including "A" or "", passes whatever the value holds.
                     If strActionIndicator = "I" Then
                         If strCurrentValue.Length > 0 Then
-                            enResult = frmTransactionBase.ValidationStates.enValid
+                            enValidationStatus = frmTransactionBase.ValidationStates.enValid
                         Else
-                            enResult = frmTransactionBase.ValidationStates.enError
+                            enValidationStatus = frmTransactionBase.ValidationStates.enError
                             FieldValidationStatus = frmTransactionBase.ValidationStates.enError
                             ErrorMessage = RequiredMessage
                         End If
                     Else
-                        enResult = frmTransactionBase.ValidationStates.enValid
+                        enValidationStatus = frmTransactionBase.ValidationStates.enValid
                     End If
                 Catch ex As Exception
 
@@ -100,7 +100,7 @@ Public Class clsSamplerFlowRate
                                 " please contact the Help Desk at: helpdesk@support.example"
             End If
         End If
-        Return enResult
+        Return enValidationStatus
     End Function
 
 
